@@ -1,12 +1,6 @@
 Partial Public Class SCRFR
     Inherits System.Windows.Forms.Form
 
-    Dim ALL_HGL As Double
-    Dim ALL_ISL As Double
-    Dim ALL_ZXR As Double
-    Dim MFB2 As Single
-    Dim MFB3 As Single
-    Dim MFB4 As Single
     ''' <summary>
     ''' Computes the grade-wide average, pass, excellent and fail rates for mykim and leaves them in
     ''' ALL_PJF, ALL_HGL, ALL_ISL and ALL_ZXR. mykim and each threshold string are read as kimcoun

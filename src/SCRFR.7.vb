@@ -5,13 +5,6 @@ Imports System.Data.OleDb
 Partial Public Class SCRFR
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Cumulative percentage cuts used when levels go by share of students, read by MISHSTR.
-    ''' </summary>
-    Private djfh2 As Single
-    Private djfh3 As Single
-    Private djfh4 As Single
-
     Private Function my_conndata_qs(ByVal my_dataset As DataTable, ByVal KIMDATA As DataTable, ByVal NEJNAME As String, ByVal PBJNAME As String, ByVal allpbj As Boolean) As DataTable
         Dim i As Integer, j As Integer
         my_dataset.TableName = "NEWVIEWT"

@@ -47,6 +47,9 @@ Partial Public Class SCRFR
     ''' 0.8500000238, so a Double exactly equal to 0.85 compares as less than it.
     ''' </summary>
     Dim MFB1 As Single = 0.85, MFB2 As Single = 0.75, MFB3 As Single = 0.6, MFB4 As Single = 0.3
+    ''' <summary>
+    ''' Cumulative percentage cuts used when levels go by share of students, read by MISHSTR.
+    ''' </summary>
     Dim djfh1 As Single = 15, djfh2 As Single = 45, djfh3 As Single = 75, djfh4 As Single = 95
     ''' <summary>
     ''' This table and the data set below live as long as the form does, so rows added to them stay
