@@ -30,7 +30,7 @@ Friend Class Dialog
             ' Registered only if both licence files exist and the stored code matches
             ' Abs(Int((getval - 1034678) / 5)) + 10324. For example, getval 1034688 gives 10326,
             ' and getval 1034677 gives Int(-0.2) = -1, so 10325.
-            If Math.Abs(Int((getval - 1034678) / 5)) + 10324 = Val(DecryptFile1(MY_FILEPATH & "\成绩分析注册码.JWGL", "YOUR_ENCRYPTION_KEY")) Then
+            If Math.Abs(Int((getval - 1034678) / 5)) + 10324 = Val(DecryptFile1(MY_FILEPATH & "\成绩分析注册码.JWGL", "cjfxzcm8")) Then
                 Label1.Text = "本机已注册"
                 OKButton.Enabled = False
             Else
@@ -50,10 +50,10 @@ Friend Class Dialog
 		' Same formula as in Load, so keep them identical. Val gives 0 for non-numeric text.
 		If Math.Abs(Int((getval - 1034678) / 5)) + 10324 = Val(Trim(Text1.Text)) Then
 			If Not File.Exists(MY_FILEPATH & "\成绩分析注册码.JWGL") Then
-				EncryptFile1(Trim(Text1.Text), MY_FILEPATH & "\成绩分析注册码.JWGL", "YOUR_ENCRYPTION_KEY")
+				EncryptFile1(Trim(Text1.Text), MY_FILEPATH & "\成绩分析注册码.JWGL", "cjfxzcm8")
 				' The Program Files folder must exist before bootp is written.
 				If Not Directory.Exists(Mid(MY_FILEPATH, 1, 2) + "\Program Files") Then Directory.CreateDirectory(Mid(MY_FILEPATH, 1, 2) + "\Program Files")
-				EncryptFile1(Trim(Text1.Text), bootp, "YOUR_ENCRYPTION_KEY")
+				EncryptFile1(Trim(Text1.Text), bootp, "cjfxzcm8")
                 MsgBox("注册成功 ！  注意：不要对" + Mid(MY_FILEPATH, 1, 1) + "盘格式化，否则需重新取得注册码", MsgBoxStyle.OKOnly + MsgBoxStyle.Question, "提示")
                 mainobj.Button1.Enabled = True
                 If BOOL_doupf = True Then BOOL_doupf = False
@@ -62,9 +62,9 @@ Friend Class Dialog
 				' When both files already exist, nothing is written.
 				If Not File.Exists(bootp) Then
 
-                    EncryptFile1(Trim(Text1.Text), MY_FILEPATH & "\成绩分析注册码.JWGL", "YOUR_ENCRYPTION_KEY")
+                    EncryptFile1(Trim(Text1.Text), MY_FILEPATH & "\成绩分析注册码.JWGL", "cjfxzcm8")
                     If Not Directory.Exists(Mid(MY_FILEPATH, 1, 2) + "\Program Files") Then Directory.CreateDirectory(Mid(MY_FILEPATH, 1, 2) + "\Program Files")
-                    EncryptFile1(Trim(Text1.Text), bootp, "YOUR_ENCRYPTION_KEY")
+                    EncryptFile1(Trim(Text1.Text), bootp, "cjfxzcm8")
                     MsgBox("已经注册 ! ", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "提示")
                     BOOL_doupf = False
                     mainobj.Button1.Enabled = True

@@ -58,8 +58,8 @@ Friend Class mainobj
         Call filetrr(False)
         If Not File.Exists(MY_FILEPATH & "\" & "jwglsh.998") Then
             If File.Exists(filename) Then
-                getval = Val(DecryptFile1(filename, ""))
-                Call EncryptFile1(Trim(Str(getval)), MY_FILEPATH & "\" & "jwglsh.998", "KEY_PLACEHOLDER_1")
+                getval = Val(DecryptFile1(filename, "jwglsh98"))
+                Call EncryptFile1(Trim(Str(getval)), MY_FILEPATH & "\" & "jwglsh.998", "jwglsh98")
             Else
                 rando1 = 30 * getrandomnumbr(1, 99) + 235
                 rando2 = 40 * getrandomnumbr(1, 99) + 134
@@ -68,11 +68,11 @@ Friend Class mainobj
                     readstr = Mid(readstr, 1, 9)
                 End If
                 getval = Val(readstr)
-                Call EncryptFile1(readstr, MY_FILEPATH & "\" & "jwglsh.998", "KEY_PLACEHOLDER_1")
-                Call EncryptFile1(readstr, filename, "KEY_PLACEHOLDER_1")
+                Call EncryptFile1(readstr, MY_FILEPATH & "\" & "jwglsh.998", "jwglsh98")
+                Call EncryptFile1(readstr, filename, "jwglsh98")
             End If
         Else
-            getval = Val(DecryptFile1(MY_FILEPATH & "\" & "jwglsh.998", "KEY_PLACEHOLDER_1"))
+            getval = Val(DecryptFile1(MY_FILEPATH & "\" & "jwglsh.998", "jwglsh98"))
         End If
         If Not File.Exists(MY_FILEPATH & "\" & "成绩分析注册码.JWGL") Then
             file1 = MY_FILEPATH & "\" & "WINVFPsh.DLL"
@@ -85,13 +85,13 @@ Friend Class mainobj
                 count = count + 1
             Next
             If File.Exists(file1) Then
-                file1val = DecryptFile1(file1, "")
+                file1val = DecryptFile1(file1, "winvfpsh")
             End If
             If File.Exists(file2) Then
-                file2val = DecryptFile1(file2, "")
+                file2val = DecryptFile1(file2, "winvfpsh")
             End If
             If File.Exists(winboot) Then
-                winbootval = DecryptFile1(winboot, "")
+                winbootval = DecryptFile1(winboot, "winvfpsh")
             End If
             If Val(file1val) >= Val(file2val) Then
                 writeval = Val(file1val)
@@ -104,15 +104,15 @@ Friend Class mainobj
             readstr = Trim(Str(writeval + 1))
             If writeval < next_times Then
                 readstr = Trim(Str(writeval + 1))
-                Call EncryptFile1(readstr, file1, "KEY_PLACEHOLDER_2")
-                Call EncryptFile1(readstr, file2, "KEY_PLACEHOLDER_2")
+                Call EncryptFile1(readstr, file1, "winvfpsh")
+                Call EncryptFile1(readstr, file2, "winvfpsh")
                 If winboot <> "" Then
-                    Call EncryptFile1(readstr, winboot, "KEY_PLACEHOLDER_2")
+                    Call EncryptFile1(readstr, winboot, "winvfpsh")
                 End If
             Else
                 Button1.Enabled = False
-                Call EncryptFile1(readstr, file1, "KEY_PLACEHOLDER_2")
-                Call EncryptFile1(readstr, file2, "KEY_PLACEHOLDER_2")
+                Call EncryptFile1(readstr, file1, "winvfpsh")
+                Call EncryptFile1(readstr, file2, "winvfpsh")
                 BOOL_doupf = True
                 Call filetrr(True)
                 Dialog.ShowDialog()
@@ -122,7 +122,7 @@ Friend Class mainobj
             MsgBox("你还有" & Str(next_times - writeval) & "次试使用次数,请注册")
         Else
             Call filetrr(True)
-            par2s = DecryptFile1(MY_FILEPATH & "\" & "成绩分析注册码.JWGL", "KEY_PLACEHOLDER_3")
+            par2s = DecryptFile1(MY_FILEPATH & "\" & "成绩分析注册码.JWGL", "cjfxzcm8")
             If Math.Abs(Int((getval - 1034678) / 5)) + 10324 <> Val(par2s) Then
                 Button1.Enabled = False
                 BOOL_doupf = True
