@@ -60,7 +60,7 @@ Partial Public Class SCRFR
         datatab1 = allpbjdatatab(publdatatab, Trim(NEJBOX.Text), "全级", checkkimtab)
 
         connecttodata1(datatab1, checkkimtab)
-        DataGridView1.DataSource = DBNull.Value
+        DataGridView1.DataSource = Nothing
 
         datatab1 = allpbjdatatab(publdatatab, Trim(NEJBOX.Text), Trim(OBJPB.Text), checkkimtab)
 
@@ -458,7 +458,7 @@ Partial Public Class SCRFR
         ProgressBar1.Visible = True
         ProgressBar1.Value = 50
         ' The grid is unbound before the new table is assigned.
-        DataGridView1.DataSource = DBNull.Value
+        DataGridView1.DataSource = Nothing
         DataGridView1.DataSource = allsdt1(publdatatab, checkkimtab)
 
         Label9.Text = NEJBOX.Text + "一分三率统计表"

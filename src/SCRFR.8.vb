@@ -59,7 +59,7 @@ Partial Public Class SCRFR
 
         Dim tableall As DataTable
 
-        DataGridView1.DataSource = DBNull.Value
+        DataGridView1.DataSource = Nothing
         ProgressBar1.Visible = True
         ProgressBar1.Value = 10
 
@@ -74,7 +74,7 @@ Partial Public Class SCRFR
         kskcount = tableall.Rows.Count
 
         ProgressBar1.Value = 50
-        DataGridView1.DataSource = DBNull.Value
+        DataGridView1.DataSource = Nothing
         ProgressBar1.Value = 70
         tableall = my_conndata_qs(tableall, KIMDATA, Trim(NEJBOX.Text), Trim(OBJPB.Text), False)
         DataGridView1.DataSource = allmy_conndata_qs2(tableall, KIMDATA, kskcount, Trim(OBJPB.Text))

@@ -25,7 +25,7 @@ Public Class SCRFR1
         If dertab.Rows.Count = 0 Then Exit Sub
         dertab.Dispose()
 
-        DataGridView2.DataSource = DBNull.Value
+        DataGridView2.DataSource = Nothing
         DataGridView2.DataSource = SCRFR.repldatanej(dertab)
 
     End Sub
@@ -61,7 +61,7 @@ Public Class SCRFR1
             End If
             ' gosumdata changes newddata in place and returns it, so the grid is rebound to show
             ' the added rows.
-            DataGridView2.DataSource = DBNull.Value
+            DataGridView2.DataSource = Nothing
             DataGridView2.DataSource = gosumdata(imporddata, newddata)
             MsgBox("成功汇总")
         Catch ex As Exception
