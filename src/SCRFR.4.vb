@@ -122,12 +122,12 @@ Partial Public Class SCRFR
             ALL_ISL = 1
         End If
 
-        For i = 1 To kimcoun '重修率-默认60
+        For i = 1 To kimcoun '学困率-学困分
             szh = 0
             For um = 0 To tdatatable.Rows.Count - 1
-                ' The >= 0 test keeps -999 marks out of the fail count even though they are below
-                ' tarr3.
-                If Val(tdatatable.Rows(um).Item(knamearr(i)).ToString) < tarr3(i) And Val(tdatatable.Rows(um).Item(knamearr(i)).ToString) >= 0 Then
+                ' The struggling line comes from MFB4, as in newcoun. The >= 0 test keeps -999 marks
+                ' out of the fail count even though they are below tarr4.
+                If Val(tdatatable.Rows(um).Item(knamearr(i)).ToString) < tarr4(i) And Val(tdatatable.Rows(um).Item(knamearr(i)).ToString) >= 0 Then
                     szh = szh + 1
                 End If
             Next
