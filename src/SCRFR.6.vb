@@ -271,15 +271,15 @@ Partial Public Class SCRFR
             MsgBox("请选择删除的科目")
         Else
             Try
-                ' RemoveAt shifts every later row up by one, so each pass deletes only the first
-                ' ticked row and then rescans from the top. The loop ends after a full pass that
-                ' finds no ticked row. Rows removed from the bound grid reach the XML file only
-                ' when Button5 saves.
+                ' Deleting a row's bound subject shifts every later row up by one, so each pass
+                ' deletes only the first ticked row and then rescans from the top. The loop ends
+                ' after a full pass that finds no ticked row. Rows deleted from the bound table
+                ' reach the XML file only when Button5 saves.
                 Do Until PDXZ = True
                     PDXZ = True
                     For I23 = 0 To DataGridView2.Rows.Count - 1 Step 1
                         If DataGridView2.Rows(I23).Cells(0).Value = True Then
-                            DataGridView2.Rows.RemoveAt(I23)
+                            DataGridView2.Rows(I23).DataBoundItem.Delete()
                             PDXZ = False
                             Exit For
                         Else
