@@ -24,6 +24,15 @@ Public Class AnalysisTests
         Return Path.Combine(d, name)
     End Function
 
+    ''' <summary>The analysis window showing 单科统计 of 语文 in scores1.xls.</summary>
+    Private Shared Function 语文Statistics() As SCRFR
+        Dim f = Program.Analysis()
+        Program.Open(f, "scores1.xls")
+        Program.Tick(f, "语文")
+        UI.Run(Sub() f.Button2.PerformClick())
+        Return f
+    End Function
+
     <Fact> Sub SubjectsAndParametersAreKeptIn参数xml()
         Dim f = Program.Analysis()
         Dim saved As New DataSet
@@ -205,10 +214,7 @@ Public Class AnalysisTests
     End Sub
 
     <Fact> Sub ExportShownTable()
-        Dim f = Program.Analysis()
-        Program.Open(f, "scores1.xls")
-        Program.Tick(f, "语文")
-        UI.Run(Sub() f.Button2.PerformClick())
+        Dim f = 语文Statistics()
         For Each name In {"单科.xls", "单科.xlsx"}
             Dim file = Temp(name)
             Assert.Equal({"成功导出！是否用EXCEL打开"}, UI.Run(Sub() f.Button3.PerformClick(), file, "Cancel"))
@@ -240,10 +246,7 @@ Public Class AnalysisTests
     End Sub
 
     <Fact> Sub ExportIsHandedToTheSpreadsheetProgram()
-        Dim f = Program.Analysis()
-        Program.Open(f, "scores1.xls")
-        Program.Tick(f, "语文")
-        UI.Run(Sub() f.Button2.PerformClick())
+        Dim f = 语文Statistics()
         Dim file = Temp("打开.xls")
         Dim log = Temp("et.log")
         Environment.SetEnvironmentVariable("ET_LOG", log)
@@ -265,10 +268,7 @@ Public Class AnalysisTests
     End Function
 
     <Fact> Sub PrintPreviewOfTableAndScoreStrips()
-        Dim f = Program.Analysis()
-        Program.Open(f, "scores1.xls")
-        Program.Tick(f, "语文")
-        UI.Run(Sub() f.Button2.PerformClick())
+        Dim f = 语文Statistics()
         Assert.Equal({"PrintPreviewDialog"}, UI.Run(Sub() f.Button16.PerformClick(), "close"))
         Dim table = Pages()
         Assert.Equal({"PrintPreviewDialog"}, UI.Run(Sub()

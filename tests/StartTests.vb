@@ -29,7 +29,10 @@ Public NotInheritable Class Program
         Return n
     End Function
 
-    ''' <summary>The analysis window, opened with 进入系统 (closed first when fresh is set).</summary>
+    ''' <summary>
+    ''' The analysis window, opened with 进入系统 after the merge or comparison window is closed (and
+    ''' the analysis window too when fresh is set), as its user goes back to it.
+    ''' </summary>
     Public Shared Function Analysis(Optional fresh As Boolean = False) As SCRFR
         Dim opened As SCRFR = Nothing
         UI.Run(Sub()
