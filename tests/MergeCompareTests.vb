@@ -8,7 +8,7 @@ Public Class MergeCompareTests
     <Fact> Sub MergeUpdatesMatchesAndAppendsTheRest()
         Dim f = Program.Analysis()
         UI.Run(Sub() f.Button12.PerformClick())
-        Dim m = UI.Forms.SCRFR1
+        Dim m = Program.Forms.SCRFR1
         Dim right = CType(m.DataGridView2.DataSource, DataTable)
         Assert.Equal(0, right.Rows.Count)
         Assert.Equal({"姓名", "班别", "语文", "数学", "英语"}, right.Columns.Cast(Of DataColumn).Take(5).Select(Function(c) c.ColumnName))
@@ -34,7 +34,7 @@ Public Class MergeCompareTests
         Assert.Equal({"请选择统计成绩科目"}, UI.Run(Sub() f.Button13.PerformClick(), "OK"))
         Program.Tick(f, "语文", "数学", "英语")
         UI.Run(Sub() f.Button13.PerformClick())
-        Dim c = UI.Forms.SCRFR2
+        Dim c = Program.Forms.SCRFR2
         Assert.Empty(UI.Run(Sub() c.Button1.PerformClick(), Data("scores1.xls")))
         Assert.Empty(UI.Run(Sub() c.Button2.PerformClick(), Data("scores2.xlsx")))
         UI.Run(Sub() c.Button3.PerformClick())

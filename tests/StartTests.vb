@@ -17,8 +17,15 @@ Public NotInheritable Class Program
         Dim saved = Path.Combine(UI.Here, "单位名称.JWGL")
         If File.Exists(saved) Then SavedName = File.ReadAllText(saved)
         StartMessages = UI.Run(Sub() My.MyProject.Forms.mainobj.Show(), "OK")
-        StartLabel = UI.Forms.mainobj.Label3.Text
+        StartLabel = Program.Forms.mainobj.Label3.Text
     End Sub
+
+    ''' <summary>The program's default form instances, which belong to the UI thread.</summary>
+    Friend Shared Function Forms() As My.MyProject.MyForms
+        Dim all As My.MyProject.MyForms = Nothing
+        UI.Run(Sub() all = My.MyProject.Forms)
+        Return all
+    End Function
 
     ''' <summary>The uses counted so far in the trial files that MY_CHECK reads.</summary>
     Public Shared Function Uses() As Integer
@@ -76,19 +83,18 @@ Public Class StartTests
         If Program.UsesBefore < 50 Then
             Assert.Equal({"你还有" & Str(50 - Program.UsesBefore) & "次试使用次数,请注册"}, Program.StartMessages)
             Assert.Equal(Program.UsesBefore + 1, Program.Uses())
-            Assert.True(UI.Forms.mainobj.Button1.Enabled)
+            Assert.True(Program.Forms.mainobj.Button1.Enabled)
         Else
             Assert.Equal({"Dialog"}, Program.StartMessages)
-            Assert.False(UI.Forms.mainobj.Button1.Enabled)
+            Assert.False(Program.Forms.mainobj.Button1.Enabled)
         End If
     End Sub
 
     <Fact> Sub WrongOrEmptyCodeIsRefusedAndWritesNothing()
-        Dim m = UI.Forms.mainobj
+        Dim m = Program.Forms.mainobj
         Dim key = Path.Combine(UI.Here, "成绩分析注册码.JWGL")
-        Assert.NotNull(Program.StartMessages)
         UI.Run(Sub() m.Button3.PerformClick())
-        Dim d = UI.Forms.Dialog
+        Dim d = Program.Forms.Dialog
         Assert.Equal("本机号码" & Str(getval), d.Label1.Text)
         For Each code In {"12345", ""}
             Dim said = UI.Run(Sub()
@@ -103,12 +109,12 @@ Public Class StartTests
     End Sub
 
     <Fact> Sub UnitNameIsSavedAndShown()
-        Dim m = UI.Forms.mainobj
+        Dim m = Program.Forms.mainobj
         Dim saved = Path.Combine(UI.Here, "单位名称.JWGL")
         ' A name saved by an earlier run was read back at this run's start.
         If Program.SavedName IsNot Nothing Then Assert.Equal(Program.SavedName, Program.StartLabel)
         UI.Run(Sub() m.Button3.PerformClick())
-        Dim d = UI.Forms.Dialog
+        Dim d = Program.Forms.Dialog
         Assert.Equal(m.Label3.Text, d.Text2.Text)
         Dim said = UI.Run(Sub()
                               d.Text2.Text = " 实验中学 "

@@ -17,13 +17,6 @@ Public NotInheritable Class UI
     ''' <summary>The last window answered that was neither a message box nor a file dialog.</summary>
     Public Shared LastDialog As Form
 
-    ''' <summary>The program's default form instances, which belong to the UI thread.</summary>
-    Friend Shared Function Forms() As My.MyProject.MyForms
-        Dim all As My.MyProject.MyForms = Nothing
-        Run(Sub() all = My.MyProject.Forms)
-        Return all
-    End Function
-
     Private Shared Function Thread() As Control
         SyncLock replies
             If host IsNot Nothing Then Return host
