@@ -36,6 +36,23 @@ Public NotInheritable Class Program
         Return n
     End Function
 
+    ''' <summary>Closes the open windows of a kind, as their user does: each shows the one it came from.</summary>
+    Private Shared Sub CloseWindows(Of T As Form)()
+        For Each w In Application.OpenForms.OfType(Of T).ToList
+            w.Close()
+        Next
+    End Sub
+
+    ''' <summary>The start window, with the windows behind it closed.</summary>
+    Friend Shared Function StartWindow() As mainobj
+        UI.Run(Sub()
+                   CloseWindows(Of SCRFR1)()
+                   CloseWindows(Of SCRFR2)()
+                   CloseWindows(Of SCRFR)()
+               End Sub)
+        Return Forms.mainobj
+    End Function
+
     ''' <summary>
     ''' The analysis window, opened with 进入系统 after the merge or comparison window is closed (and
     ''' the analysis window too when fresh is set), as its user goes back to it.
@@ -43,10 +60,9 @@ Public NotInheritable Class Program
     Public Shared Function Analysis(Optional fresh As Boolean = False) As SCRFR
         Dim opened As SCRFR = Nothing
         UI.Run(Sub()
-                   For Each w In Application.OpenForms.Cast(Of Form).Where(Function(o) TypeOf o Is SCRFR1 OrElse TypeOf o Is SCRFR2).ToList
-                       w.Close()
-                   Next
-                   If fresh Then My.MyProject.Forms.SCRFR.Close()
+                   CloseWindows(Of SCRFR1)()
+                   CloseWindows(Of SCRFR2)()
+                   If fresh Then CloseWindows(Of SCRFR)()
                    If Not My.MyProject.Forms.SCRFR.Visible Then My.MyProject.Forms.mainobj.Button1.PerformClick()
                    opened = My.MyProject.Forms.SCRFR
                End Sub)
@@ -91,7 +107,7 @@ Public Class StartTests
     End Sub
 
     <Fact> Sub WrongOrEmptyCodeIsRefusedAndWritesNothing()
-        Dim m = Program.Forms.mainobj
+        Dim m = Program.StartWindow()
         Dim key = Path.Combine(UI.Here, "成绩分析注册码.JWGL")
         UI.Run(Sub() m.Button3.PerformClick())
         Dim d = Program.Forms.Dialog
@@ -109,7 +125,7 @@ Public Class StartTests
     End Sub
 
     <Fact> Sub UnitNameIsSavedAndShown()
-        Dim m = Program.Forms.mainobj
+        Dim m = Program.StartWindow()
         Dim saved = Path.Combine(UI.Here, "单位名称.JWGL")
         ' A name saved by an earlier run was read back at this run's start.
         If Program.SavedName IsNot Nothing Then Assert.Equal(Program.SavedName, Program.StartLabel)
