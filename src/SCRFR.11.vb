@@ -84,13 +84,13 @@ Partial Public Class SCRFR
 
                 Try
                     ' Only string and numeric cells are copied, and other cell types stay DBNull.
-                    ' A missing row or cell throws, and the catch stores a single space.
-                    If IsNothing(sheet.GetRow(rnum).Cells(czc)) = False Then
-                        If sheet.GetRow(rnum).Cells(czc).CellType = NPOI.SS.UserModel.CellType.String Then
-                            mydataR(czc) = sheet.GetRow(rnum).Cells(czc).StringCellValue
+                    ' A missing row throws and a missing cell is Nothing; either stores a single space.
+                    If IsNothing(sheet.GetRow(rnum).GetCell(czc)) = False Then
+                        If sheet.GetRow(rnum).GetCell(czc).CellType = NPOI.SS.UserModel.CellType.String Then
+                            mydataR(czc) = sheet.GetRow(rnum).GetCell(czc).StringCellValue
                         End If
-                        If sheet.GetRow(rnum).Cells(czc).CellType = NPOI.SS.UserModel.CellType.Numeric Then
-                            mydataR(czc) = sheet.GetRow(rnum).Cells(czc).NumericCellValue
+                        If sheet.GetRow(rnum).GetCell(czc).CellType = NPOI.SS.UserModel.CellType.Numeric Then
+                            mydataR(czc) = sheet.GetRow(rnum).GetCell(czc).NumericCellValue
                         End If
                     Else
                         mydataR(czc) = " "
