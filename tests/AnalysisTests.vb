@@ -96,6 +96,9 @@ Public Class AnalysisTests
         Assert.Equal({"电子表格中第一行中没有 班别 列,请增加此列.请注意班别的录入如:初三(1),高二(12),不是初三[1]等"}, Program.Open(f, "no_class.xls"))
         Assert.Equal({"电子表格第一行中没有 姓名 列,请增加此列"}, Program.Open(f, "no_name.xls"))
         Assert.Same(t, Program.Shown(f))
+        ' A cell left empty keeps the next cell's score out of its column.
+        Assert.Empty(Program.Open(f, "blank_cell.xls"))
+        Assert.Equal({"初三(1)", "张三", " ", "80"}, Program.Shown(f).Rows(0).ItemArray)
     End Sub
 
     <Fact> Sub OneSubjectStatistics()
