@@ -306,7 +306,7 @@ Partial Public Class SCRFR
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         ' Like Button7, but a blank row also appears so that new subjects can be entered.
-        DataGridView2.AllowUserToAddRows = True
+        KIMSC1.Tables(0).Rows.Add()
         DataGridView2.Columns(1).ReadOnly = False
         DataGridView2.Columns(2).ReadOnly = False
     End Sub

@@ -44,6 +44,10 @@ Public Class AnalysisTests
         Dim n = f.DataGridView2.Rows.Count
         UI.Run(Sub() f.Button8.PerformClick())
         Assert.Equal(n + 1, f.DataGridView2.Rows.Count)
+        UI.Run(Sub()
+                   f.DataGridView2.Rows(n).Cells(1).Value = "PE"
+                   f.DataGridView2.Rows(n).Cells(2).Value = "50"
+               End Sub)
         Program.Tick(f)
         Assert.Equal({"请选择删除的科目"}, UI.Run(Sub() f.Button6.PerformClick(), "OK"))
         Program.Tick(f, "文综")
@@ -56,7 +60,9 @@ Public Class AnalysisTests
         Assert.Equal({"全级", "(1)", "(2)", "(3)"}, f.OBJPB.Items.Cast(Of String))
         Assert.False(f.DataGridView2.AllowUserToAddRows)
         f = Program.Analysis(fresh:=True)
-        Assert.Equal(14, f.DataGridView2.Rows.Count)
+        Assert.Equal(15, f.DataGridView2.Rows.Count)
+        Assert.Equal("PE", f.DataGridView2.Rows(14).Cells(1).Value)
+        Assert.Equal("50", f.DataGridView2.Rows(14).Cells(2).Value)
         Assert.Equal("25", f.YSPFB.Text)
         Assert.Equal("3", f.PBJBOX.Text)
         Assert.True(f.DataGridView2.Columns(1).ReadOnly)
