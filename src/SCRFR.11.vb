@@ -41,17 +41,16 @@ Partial Public Class SCRFR
         myFileName = myFileName.ToLower()
 
         mystr = ""
-        Dim fs As System.IO.FileStream
-        fs = New System.IO.FileStream(filepath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-
         Dim wk As IWorkbook
-        ' The extension decides the format: ".xlsx" opens as XSSF, and every other extension,
-        ' ".xlsm" included, opens as the older HSSF format.
-        If myFileName.Contains("xlsx") Then
-            wk = New NPOI.XSSF.UserModel.XSSFWorkbook(fs)
-        Else
-            wk = New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
-        End If
+        Using fs As New System.IO.FileStream(filepath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            ' The extension decides the format: ".xlsx" and the macro-enabled ".xlsm" open as XSSF,
+            ' and every other extension opens as the older HSSF format.
+            If myFileName.Contains("xlsx") Or myFileName.Contains("xlsm") Then
+                wk = New NPOI.XSSF.UserModel.XSSFWorkbook(fs)
+            Else
+                wk = New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
+            End If
+        End Using
         Dim shnum As Integer
         shnum = wk.NumberOfSheets
         sheet = wk.GetSheetAt(0)
@@ -66,9 +65,13 @@ Partial Public Class SCRFR
         opfiledata2 = New DataTable(sheet.SheetName)
         For cnum As Integer = kscellnum To jscellnum - 1
 
-            ' Header cells are read as strings, and a repeated header text makes Columns.Add
-            ' throw.
-            opfiledata2.Columns.Add(myrow.GetCell(cnum).StringCellValue, GetType(String))
+            ' Header cells are read as trimmed text, and a repeated header text makes Columns.Add
+            ' throw. A blank header cell is named F and its one-based position, which the loops
+            ' below leave out.
+            Dim 列名 As String = ""
+            If IsNothing(myrow.GetCell(cnum)) = False Then 列名 = Trim(myrow.GetCell(cnum).ToString)
+            If 列名 = "" Then 列名 = "F" & Trim(Str(cnum - kscellnum + 1))
+            opfiledata2.Columns.Add(列名, GetType(String))
         Next
         Dim mxr As Integer
         Dim czc As Integer
@@ -85,19 +88,20 @@ Partial Public Class SCRFR
                 Try
                     ' Only string and numeric cells are copied, and other cell types stay DBNull.
                     ' A missing row throws and a missing cell is Nothing; either stores a single space.
+                    ' Sheet column czc is table column czc - kscellnum.
                     If IsNothing(sheet.GetRow(rnum).GetCell(czc)) = False Then
                         If sheet.GetRow(rnum).GetCell(czc).CellType = NPOI.SS.UserModel.CellType.String Then
-                            mydataR(czc) = sheet.GetRow(rnum).GetCell(czc).StringCellValue
+                            mydataR(czc - kscellnum) = sheet.GetRow(rnum).GetCell(czc).StringCellValue
                         End If
                         If sheet.GetRow(rnum).GetCell(czc).CellType = NPOI.SS.UserModel.CellType.Numeric Then
-                            mydataR(czc) = sheet.GetRow(rnum).GetCell(czc).NumericCellValue
+                            mydataR(czc - kscellnum) = sheet.GetRow(rnum).GetCell(czc).NumericCellValue
                         End If
                     Else
-                        mydataR(czc) = " "
+                        mydataR(czc - kscellnum) = " "
 
                     End If
                 Catch ex As Exception
-                    mydataR(czc) = " "
+                    mydataR(czc - kscellnum) = " "
 
                 End Try
             Next
@@ -124,7 +128,7 @@ Partial Public Class SCRFR
         Next
         Dim yyflag As Boolean
         yyflag = False
-        For xx = 0 To opfiledata.Columns.Count - 1
+        For xx = 0 To opfiledata2.Columns.Count - 1
             If strtmp1(xx) = "班别" Then
                 yyflag = True
                 Exit For
@@ -139,7 +143,7 @@ Partial Public Class SCRFR
         End If
 
         yyflag = False
-        For xx = 0 To opfiledata.Columns.Count - 1
+        For xx = 0 To opfiledata2.Columns.Count - 1
             If strtmp1(xx) = "姓名" Then
                 yyflag = True
                 Exit For
