@@ -188,11 +188,10 @@ Partial Public Class SCRFR
                 sum1 = 0
                 For i = 0 To datatable2.Rows.Count - 1
                     If Val(datatable2.Rows(i).Item(strxm(j)).ToString) >= 0 Then
-                        ' Deviations are measured from sum0 divided by all rows, including rows
-                        ' with negative marks. sum1 restarts for each subject. For example, marks
-                        ' 80 and 90 in two rows give 25 + 25 = 50, then 50 / 2 = 25, and the
-                        ' spread is 5.
-                        sum1 = sum1 + (Val(datatable2.Rows(i).Item(strxm(j)).ToString) - sum0 / datatable2.Rows.Count) ^ 2
+                        ' Deviations are measured from the mean of the sitters, sum0 / sskr. sum1
+                        ' restarts for each subject. For example, marks 80 and 90 in two rows give
+                        ' 25 + 25 = 50, then 50 / 2 = 25, and the spread is 5.
+                        sum1 = sum1 + (Val(datatable2.Rows(i).Item(strxm(j)).ToString) - sum0 / sskr) ^ 2
                     End If
                 Next
             Next

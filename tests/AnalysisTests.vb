@@ -105,6 +105,16 @@ Public Class AnalysisTests
         ' A cell left empty keeps the next cell's score out of its column.
         Assert.Empty(Program.Open(f, "blank_cell.xls"))
         Assert.Equal({"初三(1)", "张三", " ", "80"}, Program.Shown(f).Rows(0).ItemArray)
+        ' A macro-enabled workbook whose header row starts in column B, with " 班别 " padded and one
+        ' header cell blank: that column is left out and the rest keep their cells.
+        Assert.Empty(Program.Open(f, "layout.xlsm"))
+        Assert.Equal({"班别", "语文", "数学", "化学", "物理 实验", "姓名"}, Program.Shown(f).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal({"初三(1)", "96", "80", "50", "70", "张三"}, Program.Shown(f).Rows(0).ItemArray)
+        ' A file that is no workbook fails to open and is left closed.
+        Dim broken = Temp("broken.xlsx")
+        File.WriteAllText(broken, "no workbook")
+        Assert.ThrowsAny(Of Exception)(Function() UI.Run(Sub() f.Button1.PerformClick(), broken))
+        File.Open(broken, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
     End Sub
 
     <Fact> Sub OneSubjectStatistics()
@@ -138,6 +148,10 @@ Public Class AnalysisTests
         Assert.Equal({"110分以上", " 1", " 1", " 0"}, Program.Row(t, "110分以上").ItemArray)
         Assert.Equal({"优秀率", " 33.3%", " 33.3%", " 33.3%"}, Program.Row(t, "优秀率").ItemArray)
         Assert.Equal(" 100", Program.Row(t, "四项综合分")(1))
+        ' 英语: (1) 90, 缺考, 105; the spread is taken about the mean of those who sat.
+        Program.Tick(f, "英语")
+        UI.Run(Sub() f.Button2.PerformClick())
+        Assert.Equal({"标准差", " 10.25", " 7.5", " 5.35"}, Program.Row(Program.Shown(f), "标准差").ItemArray)
     End Sub
 
     <Fact> Sub ClassStatistics()
