@@ -37,7 +37,7 @@ Module Module1
 #Region "判断节点是否有子节点"
     Public Function MYCHNODE(ByVal MYNODES As TreeNode) As Boolean
         Try
-            If MYNODES.Parent.GetNodeCount(False) > 0 Then
+            If MYNODES.GetNodeCount(False) > 0 Then
                 Return True
             Else
                 Return False
@@ -362,6 +362,13 @@ Module Module1
             AddHandler PrintDocument1.PrintPage, AddressOf pd_PrintMain 'connect printdocumnet object to printing memthod
         End Sub
 
+        ' A print or preview always starts at the first row and page, even when the last one
+        ' was cancelled before its last page.
+        Private Sub pd_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
+            hi = 0
+            pNo = 1
+        End Sub
+
 #Region "Get Method for Rowzoom and DataGridView"
         Public Property MyDataGridView() As DataGridView
             Get
@@ -612,6 +619,13 @@ Module Module1
 
         Public Sub New()
             AddHandler PrintDocument1.PrintPage, AddressOf pd_PrintMain 'connect printdocumnet object to printing memthod
+        End Sub
+
+        ' A print or preview always starts at the first row and page, even when the last one
+        ' was cancelled before its last page.
+        Private Sub pd_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
+            hi = 0
+            pNo = 1
         End Sub
 
 #Region "Get Method for Rowzoom and DataGridView"

@@ -1,5 +1,12 @@
 ''' <summary>The rules the jobs rest on, through the analysis window's own functions.</summary>
 Public Class RuleTests
+    <Fact> Sub NodeWithChildren()
+        Dim root As New TreeNode("全级")
+        Dim leaf = root.Nodes.Add("(1)")
+        Assert.True(MYCHNODE(root))
+        Assert.False(MYCHNODE(leaf))
+    End Sub
+
     <Fact> Sub ClassNamesFoldBracketsDigitsAndSpaces()
         Dim f = Program.Analysis()
         Dim t As New DataTable
