@@ -99,6 +99,8 @@ Partial Public Class SCRFR
             V.RowFilter = " 班别= '" & NEJNAME & PBJNAME & "'"
             bj_comp = 1
             nj_comp = 0
+            ' No total is negative, so the class's first total never ties with the grade's last.
+            zf_comp = -1
             For ZF = 0 To V.Count - 1
                 If (V(ZF)("总分")) >= 0 Then
                     If zf_comp = Convert.ToDouble(V(ZF)("总分")) Then
@@ -295,6 +297,8 @@ Partial Public Class SCRFR
             V.RowFilter = " 班别= '" & NEJNAME & PBJNAME & "'"
             bj_comp = 1
             nj_comp = 0
+            ' No total is negative, so the class's first total never ties with the grade's last.
+            zf_comp = -1
             ZF = 0
             Do Until ZF > V.Count - 1
                 If (V(ZF)("主科总分")) >= 0 Then

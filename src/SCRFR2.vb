@@ -227,6 +227,8 @@ Public Class SCRFR2
 
         H = 1
         Ll = 0
+        ' No total is negative, so the old exam's first total never counts as a tie.
+        Lprivouesum = -1
         For A As Integer = 0 To mydataView1.Count - 1
             If Lprivouesum = Convert.ToDouble(mydataView1(A).Item("总分")) Then
                 H = H + 1
