@@ -326,7 +326,7 @@ Partial Public Class SCRFR
             Next
 
             For i = 0 To US_checkkim.Rows.Count - 1
-                ProgressBar1.Value = 70 + 25 * i1 / (OBJPB.Items.Count + 1)
+                ProgressBar1.Value = 70 + 25 * i / (US_checkkim.Rows.Count + 1)
                 Dim kim, manf As String
                 kim = Trim(US_checkkim.Rows(i).Item("科目"))
                 manf = Trim(US_checkkim.Rows(i).Item("满分"))
@@ -407,13 +407,13 @@ Partial Public Class SCRFR
             Dim ms As New MemoryStream()
             workbook.Write(ms)
             workbook = Nothing
-            Dim fs As New FileStream(saveurl, FileMode.Create, FileAccess.Write)
-            Dim data As Byte() = ms.ToArray()
-            fs.Write(data, 0, data.Length)
-            fs.Flush()
-            ms.Close()
-            ms.Dispose()
-            fs.Close()
+            Using fs As New FileStream(saveurl, FileMode.Create, FileAccess.Write)
+                Dim data As Byte() = ms.ToArray()
+                fs.Write(data, 0, data.Length)
+                fs.Flush()
+                ms.Close()
+                ms.Dispose()
+            End Using
             ProgressBar1.Value = 100
             ProgressBar1.Visible = False
             If MsgBox("成功导出！是否用EXCEL打开", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then

@@ -351,7 +351,7 @@ Partial Public Class SCRFR
 
             Dim Xmmfb As Single
             For K As Integer = 0 To CHECKKIM.Rows.Count - 1
-                ProgressBar1.Value = 70 + (25 * N) / (OBJPB.Items.Count + 1)
+                ProgressBar1.Value = 70 + (25 * K) / (CHECKKIM.Rows.Count + 1)
 
                 Dim OBJMC As String = Trim(CHECKKIM.Rows(K)("科目"))
                 Dim mf As String = Trim(CHECKKIM.Rows(K)("满分"))
@@ -433,14 +433,14 @@ Partial Public Class SCRFR
 
             wb = Nothing
 
-            Dim UserFileStream As New FileStream(UsersSaveFilePath, FileMode.Create, FileAccess.Write) '写入文件
-            Dim UserFileContent() As Byte = UserMemoryStream.ToArray()
+            Using UserFileStream As New FileStream(UsersSaveFilePath, FileMode.Create, FileAccess.Write) '写入文件
+                Dim UserFileContent() As Byte = UserMemoryStream.ToArray()
 
-            UserFileStream.Write(UserFileContent, 0, UserFileContent.Length)
-            UserFileStream.Flush()
-            UserMemoryStream.Close()
-            UserMemoryStream.Dispose()
-            UserFileStream.Close()
+                UserFileStream.Write(UserFileContent, 0, UserFileContent.Length)
+                UserFileStream.Flush()
+                UserMemoryStream.Close()
+                UserMemoryStream.Dispose()
+            End Using
 
             ProgressBar1.Value = 100
             ProgressBar1.Visible = False

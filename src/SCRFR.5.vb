@@ -54,7 +54,7 @@ Partial Public Class SCRFR
                 ' Matches every class of the grade by prefix, so grade "七" takes rows whose 班别
                 ' starts with "七", such as "七1" and "七2"; the single-class branch below needs an
                 ' exact match instead.
-                If Mid(soudata.Rows(j1)("班别"), 1, Len(nejstr)) = nejstr Then
+                If Mid(soudata.Rows(j1)("班别").ToString, 1, Len(nejstr)) = nejstr Then
                     tatrow = datatab.NewRow
                     tatrow("班别") = soudata.Rows(j1)("班别")
                     tatrow("姓名") = soudata.Rows(j1)("姓名")
@@ -125,7 +125,7 @@ Partial Public Class SCRFR
         Else
 
             For j1 = 0 To soudata.Rows.Count - 1
-                If soudata.Rows(j1)("班别") = nejstr + pbjstr Then
+                If soudata.Rows(j1)("班别").ToString = nejstr + pbjstr Then
                     tatrow = datatab.NewRow
                     tatrow("班别") = soudata.Rows(j1)("班别")
                     tatrow("姓名") = soudata.Rows(j1)("姓名")
@@ -439,11 +439,13 @@ Partial Public Class SCRFR
             hssfworkbook.Write(file)
             hssfworkbook = Nothing
 
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            ' The file is closed before it is offered to Excel.
+            Using fs As System.IO.FileStream = New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
-            Dim data As Byte() = file.ToArray()
-            fs.Write(data, 0, data.Length)
-            fs.Flush()
+                Dim data As Byte() = file.ToArray()
+                fs.Write(data, 0, data.Length)
+                fs.Flush()
+            End Using
             file.Close()
             file.Dispose()
 
@@ -451,7 +453,6 @@ Partial Public Class SCRFR
             If MsgBox("成功导出！是否用EXCEL打开", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 openexcel(saveFileDialog1.FileName)
             End If
-            fs.Close()
             saveFileDialog1.Dispose()
 
         Catch ex As Exception
@@ -543,11 +544,13 @@ Partial Public Class SCRFR
             hssfworkbook.Write(file)
             hssfworkbook = Nothing
 
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            ' The file is closed before it is offered to Excel.
+            Using fs As System.IO.FileStream = New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
-            Dim data As Byte() = file.ToArray()
-            fs.Write(data, 0, data.Length)
-            fs.Flush()
+                Dim data As Byte() = file.ToArray()
+                fs.Write(data, 0, data.Length)
+                fs.Flush()
+            End Using
             file.Close()
             file.Dispose()
 
@@ -555,7 +558,6 @@ Partial Public Class SCRFR
             If MsgBox("成功导出！是否用EXCEL打开", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 openexcel(saveFileDialog1.FileName)
             End If
-            fs.Close()
             saveFileDialog1.Dispose()
 
 
