@@ -124,12 +124,13 @@ Public Class SCRFR1
 
                         zhuangtai2 = False
                         If banbie = banbie1 And xingming = xingming1 Then
+                            zhuangtai = False
                             For z = 0 To newkimda.Rows.Count - 1
                                 ziduanm = Trim(newkimda.Rows(z)("科目"))
                                 For z2 = 0 To INDARE.Columns.Count - 1
                                     ' Subjects missing from the source sheet are skipped. A
-                                    ' subject missing from GODARE throws, and rows merged before
-                                    ' that stay changed.
+                                    ' subject missing from GODARE throws to the caller, which
+                                    ' shows the error; rows merged before that stay changed.
                                     If ziduanm = Trim(INDARE.Columns(z2).ColumnName) Then
                                         ' An empty source cell leaves the destination value
                                         ' unchanged, so an import only overwrites the subjects it
@@ -186,7 +187,7 @@ Public Class SCRFR1
             ProgressBar1.Visible = False
             Return GODARE
         Catch ex As Exception
-            MsgBox(ex.Message)
+            Throw
         End Try
 
         Return GODARE
