@@ -34,7 +34,8 @@ Partial Public Class SCRFR
     End Sub
 
     ''' <summary>
-    ''' Returns the name of the first worksheet the OLE DB provider lists for the file.
+    ''' Returns the name of the first worksheet the OLE DB provider lists for the file, or "" when
+    ''' the file cannot be opened.
     ''' </summary>
     Private Function redexcelname(ByVal MYEXCLFILE As String) As String
         Dim exceltable As New DataTable
@@ -47,7 +48,7 @@ Partial Public Class SCRFR
 
 
         If myexceltype = "Excel 12.0" Then
-            conStr = "Provider=Microsoft.Jet.OLEDB.12.0;Data Source=" & MYEXCLFILE & ";Extended Properties=Excel 12.0;"
+            conStr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & MYEXCLFILE & ";Extended Properties=Excel 12.0;"
         End If
         Dim conn As New OleDbConnection(conStr)
         Try
@@ -59,6 +60,7 @@ Partial Public Class SCRFR
         Catch ex As Exception
             MsgBox(ex.Message)
             conn.Close()
+            Return ""
         End Try
 
         ' Only the first listed sheet is used, whatever the workbook's tab order.

@@ -177,7 +177,7 @@ Partial Public Class SCRFR
         Dim tline As DataRow
         If pbjstr = "全级" Then
             For i = 0 To soudata.Rows.Count - 1
-                If Mid(soudata.Rows(i).Item("班别"), 1, Len(nejstr)) = nejstr Then
+                If Mid(soudata.Rows(i).Item("班别").ToString, 1, Len(nejstr)) = nejstr Then
                     tline = tdata.NewRow
                     tline("班别") = soudata.Rows(i).Item("班别")
                     tline("姓名") = soudata.Rows(i).Item("姓名")
@@ -198,7 +198,7 @@ Partial Public Class SCRFR
 
         Else
             For tr = 0 To soudata.Rows.Count - 1
-                If soudata.Rows(tr).Item("班别") = nejstr & pbjstr Then
+                If soudata.Rows(tr).Item("班别").ToString = nejstr & pbjstr Then
                     tshu = tdata.NewRow
                     tshu("班别") = soudata.Rows(tr).Item("班别")
                     tshu("姓名") = soudata.Rows(tr).Item("姓名")
