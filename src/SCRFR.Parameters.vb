@@ -2,36 +2,36 @@ Partial Public Class SCRFR
     Inherits System.Windows.Forms.Form
 
     Public Sub openexcel(ByVal openfilename As String)
-        Dim AB146 As String
+        Dim excelexe As String
         Dim wrsdir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86)
         Dim exceldir1 As String = "\Microsoft Office 2007\Office12\EXCEL.EXE"
         Dim exceldir2 As String = "\Microsoft Office \Office12\EXCEL.EXE"
-        AB146 = ""
+        excelexe = ""
         Try
-            Dim ab90 As System.Diagnostics.Process
-            ab90 = New System.Diagnostics.Process
+            Dim excelproc As System.Diagnostics.Process
+            excelproc = New System.Diagnostics.Process
             ' FileSystem.Dir returns an empty string when nothing matches. If none of the three
             ' paths exists, FileName stays empty and Start throws. Control then passes to the
             ' et.exe fallback, the same as when Excel fails to start.
             If FileSystem.Dir("EXCEL.EXE") <> "" Then
-                AB146 = "EXCEL.EXE"
+                excelexe = "EXCEL.EXE"
             ElseIf FileSystem.Dir(wrsdir + exceldir1) <> "" Then
-                AB146 = wrsdir & exceldir1
+                excelexe = wrsdir & exceldir1
             ElseIf FileSystem.Dir(wrsdir + exceldir2) <> "" Then
-                AB146 = wrsdir + exceldir2
+                excelexe = wrsdir + exceldir2
             End If
-            ab90.StartInfo.FileName = AB146
-            ab90.StartInfo.Arguments = openfilename
-            ab90.Start()
+            excelproc.StartInfo.FileName = excelexe
+            excelproc.StartInfo.Arguments = openfilename
+            excelproc.Start()
         Catch ex1 As Exception
             Try
-                Dim ab91 As System.Diagnostics.Process
-                ab91 = New System.Diagnostics.Process
+                Dim etproc As System.Diagnostics.Process
+                etproc = New System.Diagnostics.Process
                 ' et.exe is only tried after the Excel launch throws. If this start also fails,
                 ' the message reports that neither Excel nor the WPS spreadsheet is installed.
-                ab91.StartInfo.FileName = "et.exe"
-                ab91.StartInfo.Arguments = openfilename
-                ab91.Start()
+                etproc.StartInfo.FileName = "et.exe"
+                etproc.StartInfo.Arguments = openfilename
+                etproc.Start()
             Catch ex2 As Exception
                 MsgBox("WINDOWS系统未正确安装EXCEL或WPS表格")
             End Try
@@ -132,77 +132,77 @@ Partial Public Class SCRFR
             ' Loop bounds must stay in step with the two array sizes above.
             For I23 = 0 To 14 Step 1
                 Dim KIMBAT1 As DataRow = KIM001.Rows.Add()
-                KIMBAT1.Item("科目") = Trim(subjuctname(I23).ToString)
-                KIMBAT1.Item("满分") = Trim(subjuctfs(I23).ToString)
+                KIMBAT1.Item("科目") = Trim(subjuctname(I23))
+                KIMBAT1.Item("满分") = Trim(subjuctfs(I23))
             Next
             KIMSC1.Tables.Add(KIM001)
 
-            Dim qm22mk As New DataTable("newqa1")
-            qm22mk.Columns.Add("apfso1")
-            qm22mk.Columns.Add("apfso2")
-            qm22mk.Columns.Add("apfso3")
-            qm22mk.Columns.Add("apfso4")
-            qm22mk.Columns.Add("bpfso1")
-            qm22mk.Columns.Add("bpfso2")
-            qm22mk.Columns.Add("bpfso3")
-            qm22mk.Columns.Add("bpfso4")
-            qm22mk.Columns.Add("cpfso1")
-            qm22mk.Columns.Add("cpfso2")
-            qm22mk.Columns.Add("cpfso3")
-            qm22mk.Columns.Add("cpfso4")
-            qm22mk.Columns.Add("cpfso5")
-            Dim ewrB01 As DataRow = qm22mk.Rows.Add()
-            ewrB01.Item("apfso1") = Trim(pF1.Text)
-            ewrB01.Item("apfso2") = Trim(pF2.Text)
-            ewrB01.Item("apfso3") = Trim(pF3.Text)
-            ewrB01.Item("apfso4") = Trim(pF4.Text)
-            ewrB01.Item("bpfso1") = Trim(MF1.Text)
-            ewrB01.Item("bpfso2") = Trim(MF2.Text)
-            ewrB01.Item("bpfso3") = Trim(MF3.Text)
-            ewrB01.Item("bpfso4") = Trim(MF4.Text)
-            ewrB01.Item("cpfso1") = Trim(DJFB1.Text)
-            ewrB01.Item("cpfso2") = Trim(DJFB2.Text)
-            ewrB01.Item("cpfso3") = Trim(DJFB3.Text)
-            ewrB01.Item("cpfso4") = Trim(DJFB4.Text)
-            ewrB01.Item("cpfso5") = Trim(DJFB5.Text)
-            KIMSC1.Tables.Add(qm22mk)
+            Dim pfsotab As New DataTable("newqa1")
+            pfsotab.Columns.Add("apfso1")
+            pfsotab.Columns.Add("apfso2")
+            pfsotab.Columns.Add("apfso3")
+            pfsotab.Columns.Add("apfso4")
+            pfsotab.Columns.Add("bpfso1")
+            pfsotab.Columns.Add("bpfso2")
+            pfsotab.Columns.Add("bpfso3")
+            pfsotab.Columns.Add("bpfso4")
+            pfsotab.Columns.Add("cpfso1")
+            pfsotab.Columns.Add("cpfso2")
+            pfsotab.Columns.Add("cpfso3")
+            pfsotab.Columns.Add("cpfso4")
+            pfsotab.Columns.Add("cpfso5")
+            Dim pfsorow As DataRow = pfsotab.Rows.Add()
+            pfsorow.Item("apfso1") = Trim(pF1.Text)
+            pfsorow.Item("apfso2") = Trim(pF2.Text)
+            pfsorow.Item("apfso3") = Trim(pF3.Text)
+            pfsorow.Item("apfso4") = Trim(pF4.Text)
+            pfsorow.Item("bpfso1") = Trim(MF1.Text)
+            pfsorow.Item("bpfso2") = Trim(MF2.Text)
+            pfsorow.Item("bpfso3") = Trim(MF3.Text)
+            pfsorow.Item("bpfso4") = Trim(MF4.Text)
+            pfsorow.Item("cpfso1") = Trim(DJFB1.Text)
+            pfsorow.Item("cpfso2") = Trim(DJFB2.Text)
+            pfsorow.Item("cpfso3") = Trim(DJFB3.Text)
+            pfsorow.Item("cpfso4") = Trim(DJFB4.Text)
+            pfsorow.Item("cpfso5") = Trim(DJFB5.Text)
+            KIMSC1.Tables.Add(pfsotab)
 
-            Dim qm22mk2 As New DataTable("newqa12")
-            qm22mk2.Columns.Add("FSD1")
-            qm22mk2.Columns.Add("FSD2")
-            qm22mk2.Columns.Add("FSD3")
-            qm22mk2.Columns.Add("FSD4")
-            qm22mk2.Columns.Add("FSD5")
-            qm22mk2.Columns.Add("FSD6")
-            qm22mk2.Columns.Add("FSD7")
-            qm22mk2.Columns.Add("FSD8")
-            qm22mk2.Columns.Add("FSD9")
-            qm22mk2.Columns.Add("FSD10")
-            qm22mk2.Columns.Add("FSD11")
-            qm22mk2.Columns.Add("FSD12")
-            qm22mk2.Columns.Add("FSD13")
-            Dim ewrB012 As DataRow = qm22mk2.Rows.Add()
-            ewrB012.Item("FSD1") = Trim(sc1.Text)
-            ewrB012.Item("FSD2") = Trim(sc2.Text)
-            ewrB012.Item("FSD3") = Trim(sc3.Text)
-            ewrB012.Item("FSD4") = Trim(sc4.Text)
-            ewrB012.Item("FSD5") = Trim(sc5.Text)
-            ewrB012.Item("FSD6") = Trim(sc6.Text)
-            ewrB012.Item("FSD7") = Trim(sc7.Text)
-            ewrB012.Item("FSD8") = Trim(sc8.Text)
-            ewrB012.Item("FSD9") = Trim(sc9.Text)
-            ewrB012.Item("FSD10") = Trim(sc10.Text)
-            ewrB012.Item("FSD11") = Trim(sc11.Text)
-            ewrB012.Item("FSD12") = Trim(YSPFB.Text)
-            ewrB012.Item("FSD13") = Trim(PBJBOX.Text)
-            KIMSC1.Tables.Add(qm22mk2)
+            Dim fsdtab As New DataTable("newqa12")
+            fsdtab.Columns.Add("FSD1")
+            fsdtab.Columns.Add("FSD2")
+            fsdtab.Columns.Add("FSD3")
+            fsdtab.Columns.Add("FSD4")
+            fsdtab.Columns.Add("FSD5")
+            fsdtab.Columns.Add("FSD6")
+            fsdtab.Columns.Add("FSD7")
+            fsdtab.Columns.Add("FSD8")
+            fsdtab.Columns.Add("FSD9")
+            fsdtab.Columns.Add("FSD10")
+            fsdtab.Columns.Add("FSD11")
+            fsdtab.Columns.Add("FSD12")
+            fsdtab.Columns.Add("FSD13")
+            Dim fsdrow As DataRow = fsdtab.Rows.Add()
+            fsdrow.Item("FSD1") = Trim(sc1.Text)
+            fsdrow.Item("FSD2") = Trim(sc2.Text)
+            fsdrow.Item("FSD3") = Trim(sc3.Text)
+            fsdrow.Item("FSD4") = Trim(sc4.Text)
+            fsdrow.Item("FSD5") = Trim(sc5.Text)
+            fsdrow.Item("FSD6") = Trim(sc6.Text)
+            fsdrow.Item("FSD7") = Trim(sc7.Text)
+            fsdrow.Item("FSD8") = Trim(sc8.Text)
+            fsdrow.Item("FSD9") = Trim(sc9.Text)
+            fsdrow.Item("FSD10") = Trim(sc10.Text)
+            fsdrow.Item("FSD11") = Trim(sc11.Text)
+            fsdrow.Item("FSD12") = Trim(YSPFB.Text)
+            fsdrow.Item("FSD13") = Trim(PBJBOX.Text)
+            KIMSC1.Tables.Add(fsdtab)
 
             ' When no file exists yet, it is created from the built-in subjects and the designer
             ' values of the text boxes. Later loads and saves then always find row 0 in tables 1
             ' and 2.
             KIMSC1.WriteXml(opengfile)
-            qm22mk2.Dispose()
-            qm22mk.Dispose()
+            fsdtab.Dispose()
+            pfsotab.Dispose()
             DataGridView2.DataSource = KIM001
         End If
         ' The grid opens locked, with no new-row line and with the subject and full-mark columns
@@ -217,34 +217,34 @@ Partial Public Class SCRFR
         Dim opengfile As String = Application.StartupPath & "\参数.xml"
         ' Only the text boxes are copied here. Grid edits are already in table 0 through the
         ' binding, so the single WriteXml saves all three tables.
-        Dim ewrB01 As DataRow = KIMSC1.Tables(1).Rows(0)
-        ewrB01.Item("apfso1") = Trim(pF1.Text)
-        ewrB01.Item("apfso2") = Trim(pF2.Text)
-        ewrB01.Item("apfso3") = Trim(pF3.Text)
-        ewrB01.Item("apfso4") = Trim(pF4.Text)
-        ewrB01.Item("bpfso1") = Trim(MF1.Text)
-        ewrB01.Item("bpfso2") = Trim(MF2.Text)
-        ewrB01.Item("bpfso3") = Trim(MF3.Text)
-        ewrB01.Item("bpfso4") = Trim(MF4.Text)
-        ewrB01.Item("cpfso1") = Trim(DJFB1.Text)
-        ewrB01.Item("cpfso2") = Trim(DJFB2.Text)
-        ewrB01.Item("cpfso3") = Trim(DJFB3.Text)
-        ewrB01.Item("cpfso4") = Trim(DJFB4.Text)
-        ewrB01.Item("cpfso5") = Trim(DJFB5.Text)
-        Dim ewrB012 As DataRow = KIMSC1.Tables(2).Rows(0)
-        ewrB012.Item("FSD1") = Trim(sc1.Text)
-        ewrB012.Item("FSD2") = Trim(sc2.Text)
-        ewrB012.Item("FSD3") = Trim(sc3.Text)
-        ewrB012.Item("FSD4") = Trim(sc4.Text)
-        ewrB012.Item("FSD5") = Trim(sc5.Text)
-        ewrB012.Item("FSD6") = Trim(sc6.Text)
-        ewrB012.Item("FSD7") = Trim(sc7.Text)
-        ewrB012.Item("FSD8") = Trim(sc8.Text)
-        ewrB012.Item("FSD9") = Trim(sc9.Text)
-        ewrB012.Item("FSD10") = Trim(sc10.Text)
-        ewrB012.Item("FSD11") = Trim(sc11.Text)
-        ewrB012.Item("FSD12") = Trim(YSPFB.Text)
-        ewrB012.Item("FSD13") = Trim(PBJBOX.Text)
+        Dim pfsorow As DataRow = KIMSC1.Tables(1).Rows(0)
+        pfsorow.Item("apfso1") = Trim(pF1.Text)
+        pfsorow.Item("apfso2") = Trim(pF2.Text)
+        pfsorow.Item("apfso3") = Trim(pF3.Text)
+        pfsorow.Item("apfso4") = Trim(pF4.Text)
+        pfsorow.Item("bpfso1") = Trim(MF1.Text)
+        pfsorow.Item("bpfso2") = Trim(MF2.Text)
+        pfsorow.Item("bpfso3") = Trim(MF3.Text)
+        pfsorow.Item("bpfso4") = Trim(MF4.Text)
+        pfsorow.Item("cpfso1") = Trim(DJFB1.Text)
+        pfsorow.Item("cpfso2") = Trim(DJFB2.Text)
+        pfsorow.Item("cpfso3") = Trim(DJFB3.Text)
+        pfsorow.Item("cpfso4") = Trim(DJFB4.Text)
+        pfsorow.Item("cpfso5") = Trim(DJFB5.Text)
+        Dim fsdrow As DataRow = KIMSC1.Tables(2).Rows(0)
+        fsdrow.Item("FSD1") = Trim(sc1.Text)
+        fsdrow.Item("FSD2") = Trim(sc2.Text)
+        fsdrow.Item("FSD3") = Trim(sc3.Text)
+        fsdrow.Item("FSD4") = Trim(sc4.Text)
+        fsdrow.Item("FSD5") = Trim(sc5.Text)
+        fsdrow.Item("FSD6") = Trim(sc6.Text)
+        fsdrow.Item("FSD7") = Trim(sc7.Text)
+        fsdrow.Item("FSD8") = Trim(sc8.Text)
+        fsdrow.Item("FSD9") = Trim(sc9.Text)
+        fsdrow.Item("FSD10") = Trim(sc10.Text)
+        fsdrow.Item("FSD11") = Trim(sc11.Text)
+        fsdrow.Item("FSD12") = Trim(YSPFB.Text)
+        fsdrow.Item("FSD13") = Trim(PBJBOX.Text)
         KIMSC1.WriteXml(opengfile)
         MsgBox("成功保存")
         DataGridView2.AllowUserToAddRows = False
@@ -252,7 +252,7 @@ Partial Public Class SCRFR
         DataGridView2.Columns(2).ReadOnly = True
     End Sub
 
-    Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim I23, PD61 As Integer
         Dim PDXZ As Boolean
         PDXZ = False
