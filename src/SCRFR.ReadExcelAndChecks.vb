@@ -11,16 +11,12 @@ Partial Public Class SCRFR
     Function OPEXCELGODATATAB() As DataTable
 
         Dim sheet As ISheet
-        Dim 应该的数量 As Integer
 
         Dim opfiledata As DataTable
         Dim opfiledata2 As DataTable
         Dim strtmp1() As String
         Dim filepath As String
-        Dim mystr As String
-        Dim myFileName As String
-        Dim targetfile As String
-        Dim ff As String
+        Dim fileext As String
         Dim mydataR As System.Data.DataRow
         Dim xx As Integer
         Dim RR As Integer
@@ -36,23 +32,19 @@ Partial Public Class SCRFR
 
         End If
         filepath = openfiledialog1.FileName
-        targetfile = "Excel 8.0"
-        myFileName = Path.GetExtension(filepath)
-        myFileName = myFileName.ToLower()
+        fileext = Path.GetExtension(filepath)
+        fileext = fileext.ToLower()
 
-        mystr = ""
         Dim wk As IWorkbook
         Using fs As New System.IO.FileStream(filepath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             ' The extension decides the format: ".xlsx" and the macro-enabled ".xlsm" open as XSSF,
             ' and every other extension opens as the older HSSF format.
-            If myFileName.Contains("xlsx") Or myFileName.Contains("xlsm") Then
+            If fileext.Contains("xlsx") Or fileext.Contains("xlsm") Then
                 wk = New NPOI.XSSF.UserModel.XSSFWorkbook(fs)
             Else
                 wk = New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
             End If
         End Using
-        Dim shnum As Integer
-        shnum = wk.NumberOfSheets
         sheet = wk.GetSheetAt(0)
 
         myrow = sheet.GetRow(0)
@@ -121,7 +113,6 @@ Partial Public Class SCRFR
 
 
         Next
-        ff = ""
         ReDim strtmp1(opfiledata2.Columns.Count)
         For xx = 0 To opfiledata2.Columns.Count - 1
             strtmp1(xx) = Trim(opfiledata2.Columns(xx).ColumnName)
@@ -298,13 +289,13 @@ Partial Public Class SCRFR
         Dim tmpbjgd As String
 
         Dim thdata As DataTable
-        Dim [throw] As DataRow
+        Dim kimrow As DataRow
         thdata = New DataTable("kim")
         thdata.Columns.Add("科目")
         thdata.Columns.Add("满分")
-        [throw] = thdata.Rows.Add()
-        [throw]("科目") = mykim
-        [throw]("满分") = Str(KIMMAX)
+        kimrow = thdata.Rows.Add()
+        kimrow("科目") = mykim
+        kimrow("满分") = Str(KIMMAX)
 
         dt1 = allpbjdatatab(publdatatab, Trim(NEJBOX.Text), OBJPBJSTR, thdata)
         dt1.TableName = "KKIIMI"
