@@ -119,16 +119,16 @@ Partial Public Class SCRFR
             dig.Dispose()
             '保存完成一个的excel
 
-            Dim tablename, aabc As String
+            Dim fileext, beizhu As String
             Me.Refresh()
 
             ProgressBar1.Visible = True
             ProgressBar1.Value = 10
             ' Only an extension containing "xlsx" gives the 2007 format. Anything else, including
             ' .xls, gives the 97-2003 format.
-            tablename = Path.GetExtension(saveurl).ToLower()
+            fileext = Path.GetExtension(saveurl).ToLower()
             Dim workbook As IWorkbook = Nothing
-            If tablename.Contains("xlsx") Then
+            If fileext.Contains("xlsx") Then
                 workbook = New XSSFWorkbook()
             Else
                 workbook = New HSSFWorkbook()
@@ -169,10 +169,10 @@ Partial Public Class SCRFR
             Next
             '写备注
             row = sheet.CreateRow(i + 2)
-            aabc = "备注：综合分=平均分/校平均分*" & Trim(pF1.Text) & " + 合格率/校合格率*" & Trim(pF2.Text) & " + 优秀率/校优秀率*" & Trim(pF3.Text) & " + 校学困率/学困率*" & Trim(pF4.Text)
+            beizhu = "备注：综合分=平均分/校平均分*" & Trim(pF1.Text) & " + 合格率/校合格率*" & Trim(pF2.Text) & " + 优秀率/校优秀率*" & Trim(pF3.Text) & " + 校学困率/学困率*" & Trim(pF4.Text)
             cell = row.CreateCell(0)
             cell.SetCellType(CellType.String)
-            cell.SetCellValue(aabc)
+            cell.SetCellValue(beizhu)
             projdatatable.Dispose()
             ProgressBar1.Value = 30
             '将班级的全部放在同一个sheet中
@@ -180,28 +180,28 @@ Partial Public Class SCRFR
             i1 = 0
             For i1 = 0 To OBJPB.Items.Count - 1
                 ProgressBar1.Value = 30 + 20 * i1 / (OBJPB.Items.Count + 1)
-                Dim toruanbj As Boolean = False
+                Dim hasbj As Boolean = False
                 Dim alldatatable As New DataTable
                 ' Each pass starts from a fresh grade-wide table, so nothing from an earlier class
                 ' carries over.
                 alldatatable = allpbjdatatabTF(publdatatab, Trim(NEJBOX.Text), "全级", checkkim, otherkim)
 
                 If Trim(OBJPB.Items(i1).ToString) = "全级" Then
-                    toruanbj = True
+                    hasbj = True
                 Else
                     For i = 0 To publdatatab.Rows.Count - 1
                         ' 班别 holds the grade text and the class name joined together. A sheet is
                         ' made only if at least one row has that combined value; "全级" always
                         ' qualifies.
                         If Trim(publdatatab.Rows(i)("班别")) = Trim(NEJBOX.Text) & Trim(OBJPB.Items(i1).ToString) Then
-                            toruanbj = True
+                            hasbj = True
                             Exit For
                         Else
-                            toruanbj = False
+                            hasbj = False
                         End If
                     Next
                 End If
-                If toruanbj = True Then
+                If hasbj = True Then
                     '获取班级数据
                     '增加该班的相关信息
                     alldatatable = my_conndata_qs(alldatatable, US_checkkim, Trim(NEJBOX.Text), Trim(OBJPB.Items(i1).ToString), True)
@@ -246,19 +246,19 @@ Partial Public Class SCRFR
                     ' reads A 前10%, B 前30%, C 前60%, D 前85%, E 后15%.
                     If CheckBox1.Checked = True Then
                         If CheckBox2.Checked = True Then
-                            aabc = "备注：(级名/班名) A 大(等于)优分；  B 大(等于)良分；  C 大合(等于)分；  D 大差(等于)分；  E 小于差分"
+                            beizhu = "备注：(级名/班名) A 大(等于)优分；  B 大(等于)良分；  C 大合(等于)分；  D 大差(等于)分；  E 小于差分"
                         Else
-                            aabc = "备注：(级名/班名) A 前" & Str(djfh1) & "%   B 前" & Str(djfh2) & "%  C 前" & Str(djfh3) & "%  D 前" & Str(djfh4) & "%  E 后" & Str(100 - djfh4) & "%"
+                            beizhu = "备注：(级名/班名) A 前" & Str(djfh1) & "%   B 前" & Str(djfh2) & "%  C 前" & Str(djfh3) & "%  D 前" & Str(djfh4) & "%  E 后" & Str(100 - djfh4) & "%"
                         End If
                     Else
-                        aabc = "备注:(级名/班名)"
+                        beizhu = "备注:(级名/班名)"
                     End If
 
                     '写备注
                     row = sheet.CreateRow(i + 2)
                     cell = row.CreateCell(0)
                     cell.SetCellType(CellType.String)
-                    cell.SetCellValue(aabc)
+                    cell.SetCellValue(beizhu)
                     alldatatable1.Dispose()
 
                 End If
@@ -266,20 +266,20 @@ Partial Public Class SCRFR
 
             For i1 = 0 To OBJPB.Items.Count - 1
                 ProgressBar1.Value = 50 + 20 * i1 / (OBJPB.Items.Count + 1)
-                Dim toruanbj As Boolean = False
+                Dim hasbj As Boolean = False
                 If Trim(OBJPB.Items(i1).ToString) <> "全级" Then
                     For i = 0 To publdatatab.Rows.Count - 1
                         If Trim(publdatatab.Rows(i)("班别")) = Trim(NEJBOX.Text) & Trim(OBJPB.Items(i1).ToString) Then
-                            toruanbj = True
+                            hasbj = True
                             Exit For
                         Else
-                            toruanbj = False
+                            hasbj = False
                         End If
                     Next
 
-                Else : toruanbj = True
+                Else : hasbj = True
                 End If
-                If toruanbj = True Then
+                If hasbj = True Then
                     '获取班级数据
                     Dim projdatatable1 As DataTable
                     projdatatable1 = allpbjdatatab(publdatatab, Trim(NEJBOX.Text), "全级", US_checkkim)
@@ -340,8 +340,8 @@ Partial Public Class SCRFR
                 Dim hasresult As Boolean = False
                 ' A subject sheet is created only when a column has exactly the trimmed subject
                 ' name. Subjects without such a column are skipped silently.
-                For hahaij = 0 To publdatatab.Columns.Count - 1
-                    If a(hahaij) = kim Then
+                For colnum = 0 To publdatatab.Columns.Count - 1
+                    If a(colnum) = kim Then
                         hasresult = True
                         Exit For
                     Else
@@ -391,10 +391,10 @@ Partial Public Class SCRFR
 
                         ' For example, a full mark of 150 and MFB1 of 0.8 give " 120" (Str adds a
                         ' leading space). vbCr splits the two remark parts inside one cell.
-                        aabc = "备注：1.优秀" & Str(j1 * MFB1) & "分 良好" & Str(j1 * MFB2) & "分 合格" & Str(j1 * MFB3) & "分 学困" & Str(j1 * MFB4) & "分以下 " & vbCr & "2.综合分=平均分/校平均分*" & Trim(pF1.Text) & " + 合格率/校合格率*" & Trim(pF2.Text) & " + 优秀率/校优秀率*" & Trim(pF3.Text) & " + 校学困率/学困率*" & Trim(pF4.Text)
+                        beizhu = "备注：1.优秀" & Str(j1 * MFB1) & "分 良好" & Str(j1 * MFB2) & "分 合格" & Str(j1 * MFB3) & "分 学困" & Str(j1 * MFB4) & "分以下 " & vbCr & "2.综合分=平均分/校平均分*" & Trim(pF1.Text) & " + 合格率/校合格率*" & Trim(pF2.Text) & " + 优秀率/校优秀率*" & Trim(pF3.Text) & " + 校学困率/学困率*" & Trim(pF4.Text)
                         cell = row.CreateCell(0)
                         cell.SetCellType(CellType.String)
-                        cell.SetCellValue(aabc)
+                        cell.SetCellValue(beizhu)
                         newdt.Dispose()
                     End If
                 End If

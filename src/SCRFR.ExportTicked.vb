@@ -66,17 +66,17 @@ Partial Public Class SCRFR
             End If
 
             Dim UsersSaveFilePath As String
-            Dim UsersSaveFileSaveFilePath As SaveFileDialog = New SaveFileDialog
-            UsersSaveFileSaveFilePath.Filter = "97-2003Excel(*.xls)|*.xls|2007Excel(*.xlsx)|*.xlsx"
+            Dim UsersSaveFileDialog As SaveFileDialog = New SaveFileDialog
+            UsersSaveFileDialog.Filter = "97-2003Excel(*.xls)|*.xls|2007Excel(*.xlsx)|*.xlsx"
             ' The default name joins year, month and day without zero padding, then the grade
             ' text.
-            UsersSaveFileSaveFilePath.FileName = Date.Now.Year & Date.Now.Month & Date.Now.Day & NEJBOX.Text & "考试成绩综合统计表" '获取或设置保存文件的默认文件名
-            If UsersSaveFileSaveFilePath.ShowDialog = Windows.Forms.DialogResult.Cancel Then
-                UsersSaveFileSaveFilePath.Dispose()
+            UsersSaveFileDialog.FileName = Date.Now.Year & Date.Now.Month & Date.Now.Day & NEJBOX.Text & "考试成绩综合统计表" '获取或设置保存文件的默认文件名
+            If UsersSaveFileDialog.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+                UsersSaveFileDialog.Dispose()
                 Exit Sub
             End If
-            UsersSaveFilePath = UsersSaveFileSaveFilePath.FileName
-            UsersSaveFileSaveFilePath.Dispose()
+            UsersSaveFilePath = UsersSaveFileDialog.FileName
+            UsersSaveFileDialog.Dispose()
 
             ' This repaints the form after the dialog closes, before the long export begins.
             Me.Refresh()
@@ -86,13 +86,13 @@ Partial Public Class SCRFR
             ProgressBar1.Value = 10
 
             '导出每班的成绩
-            Dim HZ As String '后缀
+            Dim fileext As String
 
             ' The chosen extension picks the format: any extension containing "xlsx" gives an XSSF
             ' (.xlsx) workbook, and anything else gives HSSF (.xls).
-            HZ = IO.Path.GetExtension(UsersSaveFilePath).ToLower
+            fileext = IO.Path.GetExtension(UsersSaveFilePath).ToLower
             Dim wb As IWorkbook = Nothing
-            If HZ.Contains("xlsx") Then
+            If fileext.Contains("xlsx") Then
                 wb = New XSSFWorkbook()
             Else
                 wb = New HSSFWorkbook()
@@ -135,10 +135,10 @@ Partial Public Class SCRFR
             row1 = sheet1.CreateRow(I + 2)
             ' The pF weights are inserted as typed. This note only describes the formula and does
             ' not compute anything.
-            Dim CC As String = "备注：综合分=平均分/校平均分*" + Trim(pF1.Text) + " + 合格率/校合格率*" + Trim(pF2.Text) + " + 优秀率/校优秀率*" + Trim(pF3.Text) + " + 校学困率/学困率*" + Trim(pF4.Text)
+            Dim beizhu As String = "备注：综合分=平均分/校平均分*" + Trim(pF1.Text) + " + 合格率/校合格率*" + Trim(pF2.Text) + " + 优秀率/校优秀率*" + Trim(pF3.Text) + " + 校学困率/学困率*" + Trim(pF4.Text)
             cell1 = row1.CreateCell(0)
             cell1.SetCellType(CellType.STRING)
-            cell1.SetCellValue(CC)
+            cell1.SetCellValue(beizhu)
 
             ProgressBar1.Value = 30
             '生成成绩表
@@ -274,20 +274,20 @@ Partial Public Class SCRFR
                     ' CheckBox2 chooses between score-based and percentage-based band wording.
                     If CheckBox1.Checked = True Then
                         If CheckBox2.Checked = True Then
-                            CC = "备注：(级名/班名) A 大(等于)优分；  B 大(等于)良分；  C 大合(等于)分；  D 大差(等于)分；  E 小于差分"
+                            beizhu = "备注：(级名/班名) A 大(等于)优分；  B 大(等于)良分；  C 大合(等于)分；  D 大差(等于)分；  E 小于差分"
                         Else
                             ' The E band is the remainder after djfh4. Because the total was
                             ' checked to be 100, that remainder equals DJFB5, e.g. djfh4 = 95
                             ' prints "后 5%". Str puts a leading space before positive numbers.
-                            CC = "备注：(级名/班名) A 前" + Str(djfh1) + "%   B 前" + Str(djfh2) + "%  C 前" + Str(djfh3) + "%  D 前" + Str(djfh4) + "%  E 后" + Str((100 - djfh4)) + "%"
+                            beizhu = "备注：(级名/班名) A 前" + Str(djfh1) + "%   B 前" + Str(djfh2) + "%  C 前" + Str(djfh3) + "%  D 前" + Str(djfh4) + "%  E 后" + Str((100 - djfh4)) + "%"
                         End If
                     Else
-                        CC = "备注:(级名/班名)"
+                        beizhu = "备注:(级名/班名)"
                     End If
                     row2 = sheet2.CreateRow(I + 2)
                     cell2 = row2.CreateCell(0)
                     cell2.SetCellType(CellType.STRING)
-                    cell2.SetCellValue(CC)
+                    cell2.SetCellValue(beizhu)
 
                 End If
 
@@ -415,10 +415,10 @@ Partial Public Class SCRFR
                         ' Each threshold is the subject's full mark times an MF ratio, e.g. full
                         ' mark 150 with MF1 = 0.8 prints 120. A non-numeric full mark gives Val =
                         ' 0, so every threshold prints 0.
-                        CC = "备注：1.优秀" + Str(Xmmfb * MFB1) + "分 良好" + Str(Xmmfb * MFB2) + "分 合格" + Str(Xmmfb * MFB3) + "分 学困" + Str(Xmmfb * MFB4) + "分以下 " + vbCr + "2.综合分=平均分/校平均分*" + Trim(pF1.Text) + " + 合格率/校合格率*" + Trim(pF2.Text) + " + 优秀率/校优秀率*" + Trim(pF3.Text) + " + 校学困率/学困率*" + Trim(pF4.Text)
+                        beizhu = "备注：1.优秀" + Str(Xmmfb * MFB1) + "分 良好" + Str(Xmmfb * MFB2) + "分 合格" + Str(Xmmfb * MFB3) + "分 学困" + Str(Xmmfb * MFB4) + "分以下 " + vbCr + "2.综合分=平均分/校平均分*" + Trim(pF1.Text) + " + 合格率/校合格率*" + Trim(pF2.Text) + " + 优秀率/校优秀率*" + Trim(pF3.Text) + " + 校学困率/学困率*" + Trim(pF4.Text)
                         cell5 = row5.CreateCell(0)
                         cell5.SetCellType(CellType.STRING)
-                        cell5.SetCellValue(CC)
+                        cell5.SetCellValue(beizhu)
                     End If
                 End If
             Next
@@ -445,7 +445,7 @@ Partial Public Class SCRFR
             ProgressBar1.Value = 100
             ProgressBar1.Visible = False
             ' Style 1 shows OK and Cancel buttons. Only OK opens the file.
-            If MsgBox("成功导出！是否用EXCEL打开", 1) = MsgBoxResult.Ok Then
+            If MsgBox("成功导出！是否用EXCEL打开", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 Call openexcel(UsersSaveFilePath)
             End If
 
