@@ -40,7 +40,7 @@ Public Class SCRFR2
     ''' <summary>
     ''' Closing this form clears all three grids and shows SCRFR again.
     ''' </summary>
-    Private Sub SCRFR1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub SCRFR2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         DataGridView3.DataSource = Nothing
         DataGridView1.DataSource = Nothing
         DataGridView2.DataSource = Nothing
@@ -61,7 +61,6 @@ Public Class SCRFR2
         Dim NEWTAB As DataTable = New DataTable("CHECKKIM")
         NEWTAB.Columns.Add("科目")
         NEWTAB.Columns.Add("满分")
-        Dim H As Integer = 1
         For s As Integer = 0 To SCRFR.DataGridView2.Rows.Count - 1
             ' Only ticked subject rows in SCRFR's grid are used. A null full mark defaults to
             ' "100".
@@ -115,7 +114,6 @@ Public Class SCRFR2
         For I As Integer = 0 To newkimda.Rows.Count - 1
             mykimver(I) = Trim(newkimda.Rows(I).Item("科目"))
         Next
-        Dim bjname As String = ""
         Dim nameobj As String = "!@#"
         Dim sumobj As Double = 0
         Dim kimobj As Integer = 0
@@ -254,7 +252,6 @@ Public Class SCRFR2
                     Exit For
                 End If
             Next
-            bjname = ""
             nameobj = ""
         Next
 
@@ -302,45 +299,44 @@ Public Class SCRFR2
             Next
         Next
 
-        Dim mymelskl As Integer
-        bjname = ""
+        Dim kimno As Integer
         nameobj = "!@#"
-        Dim myobj1 As String
-        Dim myobj2 As String
-        Dim myobj3 As String
+        Dim newscore As String
+        Dim oldscore As String
+        Dim newrank As String
         For A As Integer = 0 To newdata.Rows.Count - 1
             ProgressBar1.Value = 60 + (40 / newdata.Rows.Count * A)
             nameobj = newdata.Rows(A).Item("姓名")
             For I As Integer = 0 To mydataView1.Count - 1
                 If mydataView1(I).Item("姓名") = nameobj Then
 
-                    For mymelskl = 0 To newkimda.Rows.Count - 1
-                        If newdata.Rows(A).Item(mykimver(mymelskl)) = "缺考" Then
-                            myobj1 = "缺考"
+                    For kimno = 0 To newkimda.Rows.Count - 1
+                        If newdata.Rows(A).Item(mykimver(kimno)) = "缺考" Then
+                            newscore = "缺考"
                         Else
-                            If newdata.Rows(A).Item(mykimver(mymelskl)) >= 0 Then
-                                myobj1 = newdata.Rows(A).Item(mykimver(mymelskl))
+                            If newdata.Rows(A).Item(mykimver(kimno)) >= 0 Then
+                                newscore = newdata.Rows(A).Item(mykimver(kimno))
                             Else
-                                myobj1 = "缺考"
+                                newscore = "缺考"
                             End If
                         End If
-                        If mydataView1(I).Item(mykimver(mymelskl)) >= 0 Then
-                            myobj2 = mydataView1(I).Item(mykimver(mymelskl))
+                        If mydataView1(I).Item(mykimver(kimno)) >= 0 Then
+                            oldscore = mydataView1(I).Item(mykimver(kimno))
                         Else
-                            myobj2 = "缺考"
+                            oldscore = "缺考"
                         End If
 
                         ' Each call rebuilds and sorts the whole source table, so the work grows
                         ' with students times subjects times table size.
-                        myobj3 = kimtoint(mykimver(mymelskl), nameobj, CType(DataGridView2.DataSource, DataTable))
-                        Dim bacoinmty As String = kimtoint(mykimver(mymelskl), nameobj, CType(DataGridView1.DataSource, DataTable))
+                        newrank = kimtoint(mykimver(kimno), nameobj, CType(DataGridView2.DataSource, DataTable))
+                        Dim oldrank As String = kimtoint(mykimver(kimno), nameobj, CType(DataGridView1.DataSource, DataTable))
                         If CheckBox2.Checked = False Then
                             ' Each subject cell becomes new/old/(old subject rank minus new
                             ' subject rank). With ranks shown, new 85 ranked 3 and old 78 ranked 7
                             ' give "85(3)/78(7)/(4)".
-                            newdata.Rows(A).Item(mykimver(mymelskl)) = myobj1 & "/" & myobj2 & "/(" & Trim(Str(Val(bacoinmty) - Val(myobj3))) & ")"
+                            newdata.Rows(A).Item(mykimver(kimno)) = newscore & "/" & oldscore & "/(" & Trim(Str(Val(oldrank) - Val(newrank))) & ")"
                         Else
-                            newdata.Rows(A).Item(mykimver(mymelskl)) = myobj1 & "(" & Trim(myobj3) & ")" & "/" & myobj2 & "(" & Trim(bacoinmty) & ")" & "/(" & Trim(Str(Val(bacoinmty) - Val(myobj3))) & ")"
+                            newdata.Rows(A).Item(mykimver(kimno)) = newscore & "(" & Trim(newrank) & ")" & "/" & oldscore & "(" & Trim(oldrank) & ")" & "/(" & Trim(Str(Val(oldrank) - Val(newrank))) & ")"
                         End If
 
 
@@ -355,7 +351,6 @@ Public Class SCRFR2
                     Exit For
                 End If
             Next
-            bjname = ""
             nameobj = ""
         Next
         ' With ranks hidden, the overall rank column is dropped entirely rather than left as text.
