@@ -492,8 +492,6 @@ Module Module1
                     Continue For
                 End If
                 Dim cl As DataGridViewColumn = DGV.Columns(i)
-                Dim siz As SizeF = New SizeF
-                siz = e.Graphics.MeasureString(cl.HeaderText, PrintFont, CInt(ColumnsWidth(i)))
                 g.DrawString(cl.HeaderText, PrintFont, Brushes.Black, _
                    New RectangleF(StartPos + wInc, StartHeigth + hInc, ColumnsWidth(i) - wInc, RowHeigth - hInc))
                 g.DrawLine(Pens.Black, StartPos, StartHeigth, StartPos + ColumnsWidth(i), StartHeigth)
@@ -507,7 +505,6 @@ Module Module1
             While (hi < DGV.Rows.Count And StartHeigth < e.MarginBounds.Height)
                 StartPos = e.MarginBounds.Left
 
-                Dim text As New Object
                 For k = 0 To DGV.Columns.Count - 1
                     If DGV.Columns(k).Visible = False Then
                         Continue For
@@ -757,8 +754,6 @@ Module Module1
                         Continue For
                     End If
                     Dim cl As DataGridViewColumn = DGV.Columns(i)
-                    Dim siz As SizeF = New SizeF
-                    siz = e.Graphics.MeasureString(cl.HeaderText, PrintFont, CInt(ColumnsWidth(i)))
                     g.DrawString(cl.HeaderText, PrintFont, Brushes.Black, _
                        New RectangleF(StartPos + wInc, StartHeigth + hInc, ColumnsWidth(i) - wInc, RowHeigth - hInc))
                     g.DrawLine(Pens.Black, StartPos, StartHeigth, StartPos + ColumnsWidth(i), StartHeigth)
@@ -773,7 +768,6 @@ Module Module1
 
                 StartPos = e.MarginBounds.Left
 
-                Dim text As New Object
                 For k = 0 To DGV.Columns.Count - 1
                     If DGV.Columns(k).Visible = False Then
                         Continue For

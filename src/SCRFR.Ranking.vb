@@ -201,7 +201,7 @@ Partial Public Class SCRFR
         On Error Resume Next
         my_dataset.TableName = "NEWVIEWT"
         Dim i As Integer, j As Integer
-        Dim a As Double = 0.0F
+        Dim a As Double = 0
         Dim w As Integer
         Dim COMCODE As String = ""
         Dim V As DataView
@@ -414,7 +414,7 @@ Partial Public Class SCRFR
         On Error Resume Next
 
         Dim SCOREstr As String
-        Dim ALLKIMMAXSCR As Double = 0.0F
+        Dim ALLKIMMAXSCR As Double = 0
         Dim newds As DataTable
         '计算总分
         Dim ZCOLSSTR() As String = New String(newkimda.Rows.Count - 1) {}

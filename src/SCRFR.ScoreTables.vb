@@ -10,7 +10,7 @@ Partial Public Class SCRFR
         ' A failing statement is skipped and the next one runs, so a missing subject column leaves
         ' values unchanged instead of raising.
         On Error Resume Next
-        Dim kimname, kimsrt1 As String
+        Dim kimsrt1 As String
         Dim kimd As Integer
         Dim i, um, szh As Integer, tnt As Integer = 0
         Dim tdatatable As DataTable
@@ -63,8 +63,7 @@ Partial Public Class SCRFR
 
         For i = 1 To kimcoun
             dd(i) = InStr(kimd, kimsrt1, ",")
-            kimname = Mid(kimsrt1, kimd, dd(i) - dd(i - 1) - 1)
-            knamearr(i) = kimname
+            knamearr(i) = Mid(kimsrt1, kimd, dd(i) - dd(i - 1) - 1)
             kimd = dd(i) + 1
         Next
         ReDim kimarr(22, kimcoun)

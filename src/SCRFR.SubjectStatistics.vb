@@ -149,9 +149,7 @@ Partial Public Class SCRFR
             i = 1
             For t = 1 To kimcoun
                 r0(t) = InStr(i, r00, ",")
-                Dim s_xm As String
-                s_xm = Mid(r00, i, r0(t) - r0(t - 1) - 1)
-                strxm(t) = s_xm
+                strxm(t) = Mid(r00, i, r0(t) - r0(t - 1) - 1)
                 i = r0(t) + 1
             Next
 

@@ -108,7 +108,6 @@ Partial Public Class SCRFR
 
 
         Dim i, y, tempvalue As Integer
-        Dim kimjname As String
         Dim BALL(,) As Single
 
         Dim BALL_QSKZULF(KIMDATA.Rows.Count - 1) As Integer '优分
@@ -144,8 +143,7 @@ Partial Public Class SCRFR
 
         For i = 0 To KIMDATA.Rows.Count - 1 '取各科名
 
-            kimjname = KIMDATA.Rows(i).Item("科目")
-            KEMUNAME(i) = kimjname
+            KEMUNAME(i) = KIMDATA.Rows(i).Item("科目")
         Next
 
         '各科人数统计
