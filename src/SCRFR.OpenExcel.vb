@@ -10,10 +10,6 @@ Imports NPOI.SS.Util
 Partial Public Class SCRFR
     Inherits System.Windows.Forms.Form
 
-#Region "变量，系统参数"
-
-#End Region
-
 #Region "窗体"
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

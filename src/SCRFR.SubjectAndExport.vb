@@ -38,7 +38,6 @@ Partial Public Class SCRFR
         datatab.Columns.Add("主科级名", GetType(System.Single))
         datatab.Columns.Add("主科班名", GetType(System.Single))
 
-        '===2
         For k1 = 0 To kimdata2.Rows.Count - 1
             datatab.Columns.Add(kimdata2.Rows(k1)("科目"), GetType(System.Single))
         Next
@@ -47,7 +46,6 @@ Partial Public Class SCRFR
 
         datatab.Columns.Add("级名", GetType(System.Single))
         datatab.Columns.Add("班名", GetType(System.Single))
-        '====end
 
         If pbjstr = "全级" Then
             For j1 = 0 To soudata.Rows.Count - 1
@@ -58,10 +56,8 @@ Partial Public Class SCRFR
                     tatrow = datatab.NewRow
                     tatrow("班别") = soudata.Rows(j1)("班别")
                     tatrow("姓名") = soudata.Rows(j1)("姓名")
-                    '===1
                     For j2 = 0 To kimdata1.Rows.Count - 1
                         kim = kimdata1.Rows(j2)("科目")
-                        '=========2
                         panduanTF = False
 
                         ' Sheet headers are compared after Trim, so a header padded with spaces
@@ -72,7 +68,6 @@ Partial Public Class SCRFR
                                 Exit For
                             End If
                         Next
-                        '======2
                         If panduanTF Then
                             ' DBNull, blank, "缺考" and "缺" all become -999 so that absent students
                             ' are marked apart from a real score of 0.
@@ -89,12 +84,10 @@ Partial Public Class SCRFR
                             End If
                         Else
                         End If
-                        ''======end
                     Next
 
                     For j3 = 0 To kimdata2.Rows.Count - 1
                         kim2 = kimdata2.Rows(j3)("科目")
-                        '=========2
                         panduanTF = False
 
                         For i1 = 0 To soudata.Columns.Count - 1
@@ -103,7 +96,6 @@ Partial Public Class SCRFR
                                 Exit For
                             End If
                         Next
-                        '======2
                         If panduanTF Then
                             If IsDBNull(soudata.Rows(j1)(kim2)) Then
                                 tatrow(kim2) = -999
@@ -116,7 +108,6 @@ Partial Public Class SCRFR
                             End If
                         Else
                         End If
-                        '======end
                     Next
 
                     datatab.Rows.Add(tatrow)
@@ -129,11 +120,9 @@ Partial Public Class SCRFR
                     tatrow = datatab.NewRow
                     tatrow("班别") = soudata.Rows(j1)("班别")
                     tatrow("姓名") = soudata.Rows(j1)("姓名")
-                    ''==
 
                     For j2 = 0 To kimdata1.Rows.Count - 1
                         kim = kimdata1.Rows(j2)("科目")
-                        '=========2
                         panduanTF = False
 
                         For i1 = 0 To soudata.Columns.Count - 1
@@ -142,7 +131,6 @@ Partial Public Class SCRFR
                                 Exit For
                             End If
                         Next
-                        '======2
                         If panduanTF Then
                             If IsDBNull(soudata.Rows(j1)(kim)) Then
                                 tatrow(kim) = -999
@@ -155,13 +143,11 @@ Partial Public Class SCRFR
                             End If
                         Else
                         End If
-                        ''======end
                     Next
 
 
                     For j3 = 0 To kimdata2.Rows.Count - 1
                         kim2 = kimdata2.Rows(j3)("科目")
-                        '=========2
                         panduanTF = False
 
                         For i1 = 0 To soudata.Columns.Count - 1
@@ -170,7 +156,6 @@ Partial Public Class SCRFR
                                 Exit For
                             End If
                         Next
-                        '======2
                         If panduanTF Then
                             If IsDBNull(soudata.Rows(j1)(kim2)) Then
                                 tatrow(kim2) = -999
@@ -183,11 +168,9 @@ Partial Public Class SCRFR
                             End If
                         Else
                         End If
-                        '======end
                     Next
 
 
-                    ''==
                     datatab.Rows.Add(tatrow)
                 End If
             Next

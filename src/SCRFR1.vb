@@ -10,7 +10,7 @@ Public Class SCRFR1
     Dim newkimda As New DataTable("newkim")
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim dertab As DataTable
-        dertab = SCRFR.OPEXCELGODATATAB   '第一步取得一个数据表
+        dertab = SCRFR.OPEXCELGODATATAB
         ' An empty sheet leaves the grid as it was.
         If dertab.Rows.Count = 0 Then Exit Sub
 
@@ -21,7 +21,7 @@ Public Class SCRFR1
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim dertab As DataTable
-        dertab = SCRFR.OPEXCELGODATATAB '第一步取得一个数据表
+        dertab = SCRFR.OPEXCELGODATATAB
         If dertab.Rows.Count = 0 Then Exit Sub
         dertab.Dispose()
 
