@@ -235,9 +235,9 @@ Partial Public Class SCRFR
 
                 If HCZ = True Then '判断年级是否存在
                     tmpDataTable = my_conndata_qs(tmpDataTable, CHECKKIM, Trim(NEJBOX.Text), Trim(OBJPB.Items(N).ToString), False)
-                    Dim Hcz1 As Integer = tmpDataTable.Rows.Count
+                    Dim countsb As Integer = tmpDataTable.Rows.Count
                     '生成数据
-                    Dim dtrb As DataTable = allmy_conndata_qs2(tmpDataTable, CHECKKIM, Hcz1, Trim(OBJPB.Items(N).ToString))
+                    Dim dtrb As DataTable = allmy_conndata_qs2(tmpDataTable, CHECKKIM, countsb, Trim(OBJPB.Items(N).ToString))
 
                     Dim sheet2 As ISheet
                     ' Sheet names must be unique in a workbook. A repeated class entry, or a

@@ -8,7 +8,6 @@ Partial Public Class SCRFR
         Dim checkkimtab As DataTable
         Dim rightrow As DataRow
         Dim datatab1 As DataTable
-        Dim checknum As Integer
 
 
         ' The ratios are read before any validation, so a failed check still leaves the new values
@@ -27,7 +26,6 @@ Partial Public Class SCRFR
         checkkimtab = New DataTable("CHECKKIM")
         checkkimtab.Columns.Add("科目")
         checkkimtab.Columns.Add("满分")
-        checknum = 1
         For i = 0 To DataGridView2.Rows.Count - 1
             ' Column 0 is a checkbox; with Option Strict Off this comparison is late-bound. Only
             ' ticked subjects are counted.
@@ -417,7 +415,6 @@ Partial Public Class SCRFR
 
         Dim checkkimtab As DataTable
         Dim rightrow As DataRow
-        Dim checknum As Integer
         If publdatatab.Rows.Count = 0 Then
             MsgBox("请打开EXCEL原成绩数据")
             Exit Sub
@@ -431,7 +428,6 @@ Partial Public Class SCRFR
         checkkimtab = New DataTable("CHECKKIM")
         checkkimtab.Columns.Add("科目")
         checkkimtab.Columns.Add("满分")
-        checknum = 1
 
         ' Unlike Button10, every subject row is taken here regardless of its checkbox. The empty
         ' check below therefore fires only when the grid has no rows.
@@ -478,13 +474,11 @@ Partial Public Class SCRFR
         Dim checkkimtab As DataTable
         Dim rightrow As DataRow
 
-        Dim checknum As Integer
 
 
         checkkimtab = New DataTable("CHECKKIM")
         checkkimtab.Columns.Add("科目")
         checkkimtab.Columns.Add("满分")
-        checknum = 1
         For i = 0 To DataGridView2.Rows.Count - 1
             ' Same ticked-subject selection as Button10. It only checks that something is ticked
             ' before switching forms.

@@ -8,7 +8,6 @@ Partial Public Class SCRFR
     Private Function my_conndata_qs(ByVal my_dataset As DataTable, ByVal KIMDATA As DataTable, ByVal NEJNAME As String, ByVal PBJNAME As String, ByVal allpbj As Boolean) As DataTable
         Dim i As Integer, j As Integer
         my_dataset.TableName = "NEWVIEWT"
-        Dim COMCODE As String = ""
         Dim e_source, myqsrew As DataTable
         Dim V As DataView
         Dim KIMARRY() As String = New String(KIMDATA.Rows.Count - 1) {}
@@ -16,9 +15,9 @@ Partial Public Class SCRFR
             KIMARRY(i) = Trim(KIMDATA.Rows(i)("科目"))
         Next i
 
-        Dim yhscr, zf_comp As Double
+        Dim zf_comp As Double
         Dim bj_comp, nj_comp As Integer
-        yhscr = 0 : bj_comp = 0 : nj_comp = 0 : zf_comp = 0
+        bj_comp = 0 : nj_comp = 0 : zf_comp = 0
         Dim COMP_PBJNUM, ZF As Integer
 
         Dim KINDIDINDES As Integer, SCORE As Double, IDEXIT As Boolean
@@ -203,7 +202,6 @@ Partial Public Class SCRFR
         Dim i As Integer, j As Integer
         Dim a As Double = 0
         Dim w As Integer
-        Dim COMCODE As String = ""
         Dim V As DataView
         Dim KIMARRY() As String = New String(KIMDATA.Rows.Count - 1) {}
         '计算总分
@@ -220,9 +218,9 @@ Partial Public Class SCRFR
             Next
         Next i
 
-        Dim yhscr, zf_comp As Double
+        Dim zf_comp As Double
         Dim bj_comp, nj_comp As Integer
-        yhscr = 0 : bj_comp = 0 : nj_comp = 0 : zf_comp = 0
+        bj_comp = 0 : nj_comp = 0 : zf_comp = 0
         Dim COMP_PBJNUM, ZF As Integer
         Dim KINDIDINDES As Integer, SCORE As Double, IDEXIT As Boolean, HASKI As Boolean
         Dim ZFSCORE As Double

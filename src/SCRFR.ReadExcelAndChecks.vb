@@ -156,10 +156,8 @@ Partial Public Class SCRFR
                 If Trim(opfiledata2.Rows(RR)("班别")) <> "" And Trim(opfiledata2.Rows(RR)("姓名")) <> "" Then
                     mydataR = opfiledata.NewRow()
                     Dim kk2 As Integer
-                    Dim tt As Integer
 
                     kk2 = 0
-                    tt = 0
                     For kk = 0 To opfiledata2.Columns.Count - 1
                         ' This test must match the header loop above, so that kk2 walks the kept
                         ' columns in the order they were added.

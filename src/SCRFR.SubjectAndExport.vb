@@ -8,7 +8,6 @@ Partial Public Class SCRFR
         datatab.Columns.Add("姓名")
         datatab.Columns.Add("班别")
 
-        Dim sourow As DataRow
 
         Dim i1 As Integer
         Dim k1 As Integer
@@ -20,11 +19,9 @@ Partial Public Class SCRFR
 
         Dim panduanTF As Boolean
 
-        Dim k2 As Integer
         Dim kim2 As String
 
         Dim j3 As Integer
-        Dim j4 As Integer
 
 
         ' A subject listed twice, or in both kimdata1 and kimdata2, makes Columns.Add throw
@@ -205,7 +202,6 @@ Partial Public Class SCRFR
 
         Dim TATROW As DataRow
         '------取出要统计的科目------
-        Dim KNUM As Integer = 1
 
 
         For j1 = 0 To DataGridView2.Rows.Count - 1
@@ -335,7 +331,6 @@ Partial Public Class SCRFR
 
             Dim hssfworkbook As NPOI.SS.UserModel.IWorkbook
             Dim jdt As Integer
-            Dim field As DataColumn
 
             Dim Icell As NPOI.SS.UserModel.ICell
             Dim ct1 As NPOI.SS.UserModel.ICell
@@ -451,10 +446,8 @@ Partial Public Class SCRFR
 
             Dim hssfworkbook As NPOI.SS.UserModel.IWorkbook
             Dim jdt As Integer
-            Dim field As DataColumn
 
 
-            Dim Icell As NPOI.SS.UserModel.ICell
             Dim ct1 As NPOI.SS.UserModel.ICell
             Dim row As NPOI.SS.UserModel.IRow
 
